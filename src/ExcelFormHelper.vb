@@ -30,27 +30,32 @@ Public Class ExcelFormHelper
     Private Const SWP_NOACTIVATE As UInteger = &H10
 
     Public Shared Sub ShowOverExcel(form As Form)
-        ' This can be zero when the process has no main window handle.
-        Dim hwnd As IntPtr = Process.GetCurrentProcess().MainWindowHandle
+        Try
+            ' This can be zero when the process has no main window handle.
+            Dim hwnd As IntPtr = Process.GetCurrentProcess().MainWindowHandle
 
-        ' Si no se encuentra el handle, intentarlo con FindWindow
-        If hwnd = IntPtr.Zero Then
-            ' XLMAIN is Excel's main window class. A null title matches the first such window,
-            ' which may belong to another Excel instance.
-            hwnd = FindWindow("XLMAIN", Nothing)
-        End If
+            ' Si no se encuentra el handle, intentarlo con FindWindow
+            If hwnd = IntPtr.Zero Then
+                ' XLMAIN is Excel's main window class. A null title matches the first such window,
+                ' which may belong to another Excel instance.
+                hwnd = FindWindow("XLMAIN", Nothing)
+            End If
 
-        ' If no handle is found, the form is neither reparented nor raised.
-        If hwnd <> IntPtr.Zero Then
-            ' Establecer Excel como padre del formulario
-            SetParent(form.Handle, hwnd)
+            ' If no handle is found, the form is neither reparented nor raised.
+            If hwnd <> IntPtr.Zero Then
+                ' Establecer Excel como padre del formulario
+                SetParent(form.Handle, hwnd)
 
-            ' Traer el formulario al frente temporalmente
-            SetWindowPos(form.Handle, HWND_TOPMOST, 0, 0, 0, 0, SWP_NOMOVE Or SWP_NOSIZE Or SWP_NOACTIVATE)
+                ' Traer el formulario al frente temporalmente
+                SetWindowPos(form.Handle, HWND_TOPMOST, 0, 0, 0, 0, SWP_NOMOVE Or SWP_NOSIZE Or SWP_NOACTIVATE)
 
-            ' Liberar el TopMost para evitar que el form quede bloqueado
-            SetWindowPos(form.Handle, HWND_NOTOPMOST, 0, 0, 0, 0, SWP_NOMOVE Or SWP_NOSIZE Or SWP_NOACTIVATE)
-        End If
+                ' Liberar el TopMost para evitar que el form quede bloqueado
+                SetWindowPos(form.Handle, HWND_NOTOPMOST, 0, 0, 0, 0, SWP_NOMOVE Or SWP_NOSIZE Or SWP_NOACTIVATE)
+            End If
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+            ' Sin las funciones de ventana de user32 (como en Mono), el formulario se muestra sin
+            ' padre, igual que cuando no se encuentra la ventana de Excel.
+        End Try
     End Sub
 
 End Class

@@ -52,4 +52,8 @@ Public Class FormAuxiliarForm1
         ComboBox2.Items.Add("MANTENIMIENTO")
     End Sub
 
+    Private Sub CommandButton1_Click(sender As Object, e As EventArgs) Handles CommandButton1.Click
+        Me.Close()
+    End Sub
+
 End Class
