@@ -80,12 +80,13 @@ Module ElectricalInstallationModule
                 i = totalHoja
                 buscaCod = ""
             Else
-                If i = totalHoja And buscaCod = "" Then
+                If i = totalHoja And buscaCod <> "" Then
                     formIER.lblDescripcion.Text = "No se encontro el codigo en la base de datos (CatGeneral)."
                 End If
             End If
         Next i
         ws.Sheets("CatGeneral").Visible = False
+        ws.Sheets(hoja).Select
         DeOptimizeCode()
     End Sub
 
@@ -546,8 +547,9 @@ errores:
             EstablecerColorIER(Color.FromArgb(240, 240, 240))
         Else
             Dim iX As Integer
-            ' Columns from the selected schedule up to numeroCedula-1 move one place left, then
-            ' the array is cut to upper bound numeroCedula-1.
+            ' numeroCedula is the count before deleting. Columns from the selected schedule up to
+            ' numeroCedula-1 move one place left, then the array is cut to upper bound
+            ' numeroCedula-2, and the previous schedule (or the first) is shown.
             For iX = CInt(formIER.txtCedula2.Text) - 1 To numeroCedula - 1
                 If iX < numeroCedula - 1 Then
                     arregloCe(0, iX) = arregloCe(0, iX + 1)
@@ -562,14 +564,9 @@ errores:
                     arregloCe(9, iX) = arregloCe(9, iX + 1)
                 End If
             Next
-            ReDim Preserve arregloCe(9, numeroCedula - 1)
-            formIER.txtCedula2.Text = formIER.txtCedula2.Text - 1
-            formIER.txtCedulaEtiqueta.Text = arregloCe(0, formIER.txtCedula2.Text)
-            formIER.txtCedulaConsecutivo.Text = arregloCe(1, formIER.txtCedula2.Text)
-            formIER.txtCedulaCodigo.Text = arregloCe(2, formIER.txtCedula2.Text)
-            Dim col As Color = Color.FromArgb(CInt(arregloCe(7, formIER.txtCedula2.Text)), CInt(arregloCe(8, formIER.txtCedula2.Text)), CInt(arregloCe(9, formIER.txtCedula2.Text)))
-            formIER.btnCedulaColor.BackColor = col
-            EstablecerColorIER(col)
+            ReDim Preserve arregloCe(9, numeroCedula - 2)
+            If formIER.txtCedula2.Text > 1 Then formIER.txtCedula2.Text = formIER.txtCedula2.Text - 1
+            CargaCe()
         End If
         DeOptimizeCode()
     End Sub
@@ -608,11 +605,11 @@ errores:
         formIER.txtCable1.Text = formIER.txtCable1.Text - 1
         arregloCe(6, formIER.txtCedula2.Text - 1) = formIER.txtCable1.Text
         ' Removes the entry at the selected cable position (txtCable2) from all three lists, then
-        ' selects the previous cable.
+        ' selects the previous cable (the new first one when the first is removed).
         arregloCe(3, formIER.txtCedula2.Text - 1) = EliminarCa(arregloCe(3, formIER.txtCedula2.Text - 1), "", formIER.txtCable2.Text)
         arregloCe(4, formIER.txtCedula2.Text - 1) = EliminarCa(arregloCe(4, formIER.txtCedula2.Text - 1), "", formIER.txtCable2.Text)
         arregloCe(5, formIER.txtCedula2.Text - 1) = EliminarCa(arregloCe(5, formIER.txtCedula2.Text - 1), "", formIER.txtCable2.Text)
-        formIER.txtCable2.Text = formIER.txtCable2.Text - 1
+        If formIER.txtCable2.Text > 1 Or formIER.txtCable1.Text = 0 Then formIER.txtCable2.Text = formIER.txtCable2.Text - 1
 
         ' Once the count reaches 0 or less there is nothing to show, so the fields are cleared.
         If formIER.txtCable1.Text < 0 Then
@@ -668,7 +665,7 @@ errores:
         ' Overwrites label, consecutive, code and color of the selected schedule; its cables are
         ' untouched.
         arregloCe(0, formIER.txtCedula2.Text - 1) = formIER.txtCedulaEtiqueta.Text
-        arregloCe(1, formIER.txtCedula2.Text - 1) = formIER.txtCedulaConsecutivo.Text
+        arregloCe(1, formIER.txtCedula2.Text - 1) = formIER.txtCedulaConsecutivo.Text - 1
         arregloCe(2, formIER.txtCedula2.Text - 1) = formIER.txtCedulaCodigo.Text
 
         Dim i As Integer = CInt(formIER.txtCedula2.Text - 1)
@@ -731,7 +728,7 @@ errores:
 
     Public Sub SiguientePuntoIER(perfil As String, conteo As Integer, datos() As Double)
         Dim lmtPts As Integer
-        Dim arr2() As Object
+        Dim arr2 As Object
         Dim xCoord As Double
         Dim yCoord As Double
         OptimizeCode()
@@ -894,7 +891,7 @@ enMassage:
 
                 tlMText = acadDoc.ModelSpace.AddMText(ptEtiqueta, 30, perfil & "-" & conteo)
 
-                tlMText.ScaleEntity(ptEtiqueta, ProcessModule.formActual.TxtTamanoEtiqueta.Text)
+                tlMText.ScaleEntity(ptEtiqueta, formIER.txtTamañoEtiqueta.Text)
 
                 acadApp.Visible = True
                 acadApp.WindowState = 3
@@ -902,6 +899,8 @@ enMassage:
                 formIER.txtCedulaConsecutivo.Text = formIER.txtCedulaConsecutivo.Text + 1
                 conteo = formIER.txtCedulaConsecutivo.Text
             Next
+            ' Back to the last one used, as in the branch above: the caller advances it once more.
+            formIER.txtCedulaConsecutivo.Text = formIER.txtCedulaConsecutivo.Text - 1
         End If
         ' Keeps the last consecutive in the current schedule so a save carries it.
         arregloCe(1, CInt(formIER.txtCedula2.Text - 1)) = formIER.txtCedulaConsecutivo.Text
@@ -1009,7 +1008,7 @@ saliendo:
 
     Public Sub SubeCe()
         OptimizeCode()
-        textChangedFromUser = True
+        textChangedFromUser = False
         If Val(formIER.txtCedula2.Text) < Val(formIER.txtCedula1.Text) Then
             formIER.txtCedula2.Text = formIER.txtCedula2.Text + 1
         Else

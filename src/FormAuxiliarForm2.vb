@@ -48,7 +48,7 @@ Public Class FormAuxiliarForm2
     End Sub
 
     Sub EnviarDatosIE()
-        Dim X_Item As String
+        Dim X_Item As String = ComboBox1.Text
         Try
             OptimizeCode()
             Dim X_sheet As String

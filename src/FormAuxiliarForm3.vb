@@ -12,7 +12,8 @@ Public Class FormAuxiliarForm3
             With ProcessModule.excelApp.ActiveWorkbook
                 ' If P_Sel matches none of these cases, the list stays empty and the title is
                 ' unchanged.
-                Select Case .Sheets("listas").Range("P_Sel").Value
+                Dim A As String = .Sheets("listas").Range("P_Sel").Value
+                Select Case A
                     Case "D50" ' Formato formatB general
                         Me.Text = "Cables y Alimentadores UNIFORMAT"
                         ElectricalInstallationModule.PopulateComboBoxFromRange("CA", ComboBox1)
@@ -69,7 +70,8 @@ Public Class FormAuxiliarForm3
                 clave = ComboBox1.Text
                 ' If P_Sel matches none of these cases, cel stays Nothing and the warning below is
                 ' shown.
-                Select Case .Sheets("listas").Range("P_Sel").Value 'esta en D50 version antes de cero
+                Dim A As String = .Sheets("listas").Range("P_Sel").Value
+                Select Case A 'esta en D50 version antes de cero
                     Case "D50" ' Formato formatB general
                         ' xlWhole matches only the entire cell value, so a partial key finds
                         ' nothing.

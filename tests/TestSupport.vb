@@ -66,7 +66,8 @@ End Module
 
 ''' <summary>
 ''' One run of the add-in as the host loads it: the Excel stand-in with a workbook built by the
-''' test, ThisAddIn, and the AutoCAD stand-in when a drawing is given. Ribbon handlers are called
+''' test, the host's window titled with Excel's caption (for AppActivate), ThisAddIn, and the AutoCAD
+''' stand-in when a drawing is given. Ribbon handlers are called
 ''' directly, since the licence check refuses on this machine.
 ''' </summary>
 Public NotInheritable Class World
@@ -90,6 +91,7 @@ Public NotInheritable Class World
         Dim addIn As New selvimex.ThisAddIn(App)
         selvimex.ProcessModule.excelApp = Nothing
         formsBefore = Application.OpenForms.Cast(Of Form)().ToArray()
+        Call New Form With {.Text = App.Caption}.Show()
         If drawing IsNot Nothing Then
             File.WriteAllText(Path.Combine(Folder, "plano.txt"), drawing)
             File.WriteAllText(Path.Combine(Folder, "picks.txt"), picks)
