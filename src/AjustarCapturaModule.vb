@@ -146,8 +146,8 @@ Module AjustarCapturaModule
                         limHY(0) = objetoDXF.Left + objetoDXF.Width
                         limHX(1) = objetoDXF.Top
                         limHY(1) = objetoDXF.Top + objetoDXF.Height
-                        ' The probe point offsets both X and Y by half the picture's width.
-                        If (limHX(0) < X + (ancho_figura * 0.5) And limHY(0) > X + (ancho_figura * 0.5) And limHX(1) < Y + (ancho_figura * 0.5) And limHY(1) > Y + (ancho_figura * 0.5)) Then
+                        ' The probe point is the picture's centre: half its width across, half its height down.
+                        If (limHX(0) < X + (ancho_figura * 0.5) And limHY(0) > X + (ancho_figura * 0.5) And limHX(1) < Y + (alto_figura * 0.5) And limHY(1) > Y + (alto_figura * 0.5)) Then
                             re_acomodarCaptura = False
                             Exit For
                         End If
@@ -199,7 +199,7 @@ Module AjustarCapturaModule
                         limHY(0) = objetoDXF.Left + objetoDXF.Width
                         limHX(1) = objetoDXF.Top
                         limHY(1) = objetoDXF.Top + objetoDXF.Height
-                        If (limHX(0) < X + (ancho_figura * 0.5) And limHY(0) > X + (ancho_figura * 0.5) And limHX(1) < Y + (ancho_figura * 0.5) And limHY(1) > Y + (ancho_figura * 0.5)) Then
+                        If (limHX(0) < X + (ancho_figura * 0.5) And limHY(0) > X + (ancho_figura * 0.5) And limHX(1) < Y + (alto_figura * 0.5) And limHY(1) > Y + (alto_figura * 0.5)) Then
                             acomodarCaptura = False
                             Exit For
                         End If

@@ -187,7 +187,7 @@ Finalizar:
                 For Each shp As Excel.Shape In hoja.Shapes
                     Dim ContImaTot As Integer
                     ContImaTot = hoja.Shapes.Count
-                    If shp.Type = MsoShapeType.msoPicture And (Left(shp.Name, 7) = "CAP-TELRANOR-" Or shp.Name = "TELRANOR" Or Left(shp.Name, 6) = "Imagen") Then
+                    If shp.Type = MsoShapeType.msoPicture And (Left(shp.Name, 7) = "CAP-GD-" Or shp.Name = "GD" Or shp.Name = "TELRANOR" Or Left(shp.Name, 6) = "Imagen") Then
                         imaCont = imaCont + 1
                     End If
                     ' This runs for every shape, so the last shape in the collection sets the

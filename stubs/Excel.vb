@@ -149,9 +149,8 @@ Namespace Microsoft.Office.Interop.Excel
             End Using
         End Function
 
-        ' Both dialogs open in the active workbook's folder, as Excel's open in its current one (Mono's would
-        ' otherwise open in the folder last used by any program, and list it on a thread that fails when the
-        ' dialog is answered before the list is done).
+        ' Both dialogs open in the active workbook's folder, as Excel's open in its current one; Mono's would
+        ' open in the folder any program last used (~/.mono/mwf_config).
         Private Function StartFolder() As String
             Return If(Active?.Path, "")
         End Function

@@ -45,6 +45,11 @@ Public Module Dialogs
     Private Sub Answer(dialog As Form, reply As String)
         Dim owner = dialog.GetType().GetField("owner", Hidden)?.GetValue(dialog)
         Dim button = "OK"
+        If TypeOf owner Is FileDialog Then
+            ' Mono's file dialog lists its folder on a thread that fails if the dialog closes first.
+            Dim vfs = GetType(FileDialog).GetField("vfs", Hidden).GetValue(owner)
+            TryCast(vfs.GetType().GetField("worker", Hidden).GetValue(vfs), Threading.Thread)?.Join(5000)
+        End If
         If reply.StartsWith("text:") Then
             AllControls(dialog).OfType(Of TextBox)().First().Text = reply.Substring(5)
         ElseIf reply.StartsWith("color:") Then
@@ -121,5 +126,6 @@ Public NotInheritable Class World
         For Each wb As Excel.Workbook In App.Workbooks.Cast(Of Excel.Workbook)().ToList()
             wb.Close(SaveChanges:=False)
         Next
+        Directory.Delete(Folder, True)
     End Sub
 End Class
