@@ -182,8 +182,8 @@ Finalizar:
                 tamoric_w = LibroAct.Range(colfilAct.Cells(19, 14), colfilAct.Cells(64, 23)).Width
                 Dim imaCont As Integer
                 imaCont = 0
-                Dim bloqueF As Integer
-                Dim bloqueC As Integer
+                Dim bloqueF As Integer = 0
+                Dim bloqueC As Integer = 0
                 For Each shp As Excel.Shape In hoja.Shapes
                     Dim ContImaTot As Integer
                     ContImaTot = hoja.Shapes.Count

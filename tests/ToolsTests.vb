@@ -178,9 +178,9 @@ Public Class ToolsTests
     Public Sub CreaPDFhojas2WritesOnePdfPerSheetWithItsComputedPrintArea()
         Using world As New World(Sub(wb)
             Dim res = wb.AddWorksheet("Resumen")
-            res.Cell("C2").Value = "pdf-uno" : res.Cell("C3").Value = "pdf-dos"
+            res.Cell("C2").Value = "pdf-uno" : res.Cell("C3").Value = "pdf-dos" : res.Cell("C4").Value = "pdf-tres"
             wb.AddWorksheet("Generales").Cell("A1").Value = "generales"
-            For Each n In {"H1", "H2"}
+            For Each n In {"H1", "H2", "H3"}
                 Dim ws = wb.AddWorksheet(n)
                 For Each c In {"A1", "L69", "A70", "X69", "X131", "X132", "L131"}
                     ws.Cell(c).Value = n & "-" & c
@@ -194,7 +194,7 @@ Public Class ToolsTests
             Next
         End Sub)
             Assert.Empty(Dialogs.Run(Sub() World.Click("BtnPdf")))
-            Assert.Equal({"pdf-dos.pdf", "pdf-uno.pdf"}, Directory.GetFiles(world.Folder, "*.pdf").Select(AddressOf Path.GetFileName).OrderBy(Function(f) f))
+            Assert.Equal({"pdf-dos.pdf", "pdf-tres.pdf", "pdf-uno.pdf"}, Directory.GetFiles(world.Folder, "*.pdf").Select(AddressOf Path.GetFileName).OrderBy(Function(f) f))
             Dim pdf = Function(f As String) File.ReadAllText(Path.Combine(world.Folder, f), Text.Encoding.GetEncoding(28591))
             Dim uno = pdf("pdf-uno.pdf"), dos = pdf("pdf-dos.pdf")
             ' H1 has no pictures: A1:L69 only.
@@ -203,8 +203,11 @@ Public Class ToolsTests
             ' H2: A1:L69 and two image pages M1:X131.
             Assert.Contains("(H2-L69)", dos) : Assert.Contains("(H2-X131)", dos)
             Assert.DoesNotContain("H2-A70", dos) : Assert.DoesNotContain("H2-X132", dos) : Assert.DoesNotContain("H2-L131", dos)
+            ' H3, with no pictures after H2, keeps to A1:L69: the grid is not carried over.
+            Dim tres = pdf("pdf-tres.pdf")
+            Assert.Contains("(H3-L69)", tres) : Assert.DoesNotContain("H3-X69", tres)
             Dim saved = world.Saved()
-            Assert.All({"H1", "H2"}, Sub(n) Assert.Equal(0, saved.Worksheet(n).PageSetup.PrintAreas.Count()))
+            Assert.All({"H1", "H2", "H3"}, Sub(n) Assert.Equal(0, saved.Worksheet(n).PageSetup.PrintAreas.Count()))
         End Using
     End Sub
 
