@@ -29,7 +29,12 @@ Public Class CuantificadorGDRibbon
     End Sub
 
     Private Sub BtnEstructura_Click(sender As Object, e As RibbonControlEventArgs) Handles BtnEstructura.Click
-        If myFormEstructuraMetalica Is Nothing OrElse myFormEstructuraMetalica.IsDisposed Then myFormEstructuraMetalica = New FormEstructuraMetalica()
+        ' A new form fills its sheet lists in its Load; one hidden by Ocultar, which empties them, is filled here.
+        If myFormEstructuraMetalica Is Nothing OrElse myFormEstructuraMetalica.IsDisposed Then
+            myFormEstructuraMetalica = New FormEstructuraMetalica()
+        ElseIf Not myFormEstructuraMetalica.Visible Then
+            MetalicStructureModule.LoadWorksheetLists()
+        End If
         myFormEstructuraMetalica.Show()
     End Sub
 

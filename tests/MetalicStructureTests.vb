@@ -80,6 +80,24 @@ Public Class MetalicStructureTests
             Assert.Equal({"IPR-200x15", "14.88", "0.7925"}, {f.CmbPerfilImca.Text, f.LblPeso.Text, f.LblPerimetro.Text})
             Assert.Empty(Elegir(f, "HSS", "4x4x.250"))
             Assert.Equal({"HSS-4x4x.250", "18.17", "0.4064"}, {f.CmbPerfilImca.Text, f.LblPeso.Text, f.LblPerimetro.Text})
+            ' An equal angle's painted outline is 4 × its leg.
+            Assert.Empty(Elegir(f, "L", "51x51x6.4"))
+            Assert.Equal({"L-51x51x6.4", "4.75", "0.2032"}, {f.CmbPerfilImca.Text, f.LblPeso.Text, f.LblPerimetro.Text})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AfterOcultarTheRibbonListsTheVisibleSheetsAgainOnce()
+        Using world As New World(AddressOf Libro)
+            Dim f = Abrir()
+            Assert.Empty(Clic(f.BtnOcultar))
+            world.Book.Sheets.Add(After:=world.Book.Sheets("Pintura"))
+            Assert.Empty(Dialogs.Run(Sub() World.Click("BtnEstructura")))
+            Assert.Empty(Dialogs.Run(Sub() World.Click("BtnEstructura")))
+            Assert.Same(f, CuantificadorGDRibbon.myFormEstructuraMetalica)
+            For Each lista In {f.CmbHojaA50, f.CmbHojaA36, f.CmbPerimetro}
+                Assert.Equal({"A50", "A36", "Pintura", "Hoja5"}, lista.Items.Cast(Of String)())
+            Next
         End Using
     End Sub
 
