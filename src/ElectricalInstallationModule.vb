@@ -333,6 +333,8 @@ Module ElectricalInstallationModule
                 formIER.txtCedulaConsecutivo.Text = formIER.txtCedulaConsecutivo.Text + 1
             Loop
 errores:
+            ' Back to the last one used, as in SiguientePuntoIER: the caller advances it once more.
+            formIER.txtCedulaConsecutivo.Text = formIER.txtCedulaConsecutivo.Text - 1
         End If
         DeOptimizeCode()
     End Sub
@@ -472,24 +474,24 @@ errores:
                 ' which evaluates to 3.125.
                 wbLibro.Sheets(Hoja).Cells(Linea, 5).Formula = "=(" & largo & "*" & formIER.txtFactorDeEscala.Text & ")" & "+(" & coca & "*2)"
                 wbLibro.Sheets(Hoja).Cells(Linea, 8).Value = Numero
-                If datos(0) <> 0 And wbLibro.Sheets(Hoja).Cells(Linea, 6).Value = "" Then
+                If datos(0) <> 0 And wbLibro.Sheets(Hoja).Cells(Linea, 6).Text = "" Then
                     wbLibro.Sheets(Hoja).Cells(Linea, 6).Value = datos(0)
                 Else
-                    If wbLibro.Sheets(Hoja).Cells(Linea, 6).Value <> "" Then
+                    If wbLibro.Sheets(Hoja).Cells(Linea, 6).Text <> "" Then
                         MsgBox("La columna Ancho ya tiene datos, verifique.")
                     End If
                 End If
-                If datos(1) <> 0 And wbLibro.Sheets(Hoja).Cells(Linea, 7).Value = "" Then
+                If datos(1) <> 0 And wbLibro.Sheets(Hoja).Cells(Linea, 7).Text = "" Then
                     wbLibro.Sheets(Hoja).Cells(Linea, 7).Value = datos(1)
                 Else
-                    If wbLibro.Sheets(Hoja).Cells(Linea, 7).Value <> "" Then
+                    If wbLibro.Sheets(Hoja).Cells(Linea, 7).Text <> "" Then
                         MsgBox("La columna Alto ya tiene datos, verifique.")
                     End If
                 End If
-                If datos(2) <> 0 And wbLibro.Sheets(Hoja).Cells(Linea, 9).Value = "" Then
+                If datos(2) <> 0 And wbLibro.Sheets(Hoja).Cells(Linea, 9).Text = "" Then
                     wbLibro.Sheets(Hoja).Cells(Linea, 9).Value = datos(2)
                 Else
-                    If wbLibro.Sheets(Hoja).Cells(Linea, 9).Value <> "" Then
+                    If wbLibro.Sheets(Hoja).Cells(Linea, 9).Text <> "" Then
                         MsgBox("La columna Factor ya tiene datos, verifique.")
                     End If
                 End If

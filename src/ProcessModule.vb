@@ -651,34 +651,34 @@ ErroTipoEntidad:
                 ' Factor in columns F–I. A zero means "not given". A cell that already holds a
                 ' value is never overwritten; a message is shown instead.
                 Dim cbx As Boolean = datos(0) <> 0
-                If cbx And excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 6).Value = "" Then
+                If cbx And excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 6).Text = "" Then
                     excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 6).Value = datos(0)
                 Else
-                    If excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 6).Value <> "" Then
+                    If excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 6).Text <> "" Then
                         MsgBox("La columna Ancho ya tiene datos, verifique.")
                     End If
                 End If
                 cbx = datos(1) <> 0
-                If cbx And excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 7).Value = "" Then
+                If cbx And excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 7).Text = "" Then
                     excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 7).Value = datos(1)
                 Else
-                    If excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 7).Value <> "" Then
+                    If excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 7).Text <> "" Then
                         MsgBox("La columna Alto ya tiene datos, verifique.")
                     End If
                 End If
                 cbx = datos(2) <> 0
-                If cbx And excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 8).Value = "" Then
+                If cbx And excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 8).Text = "" Then
                     excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 8).Value = datos(2)
                 Else
-                    If excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 8).Value <> "" Then
+                    If excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 8).Text <> "" Then
                         MsgBox("La columna Piezas ya tiene datos, verifique.")
                     End If
                 End If
                 cbx = datos(3) <> 0
-                If cbx And excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 9).Value = "" Then
+                If cbx And excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 9).Text = "" Then
                     excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 9).Value = datos(3)
                 Else
-                    If excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 9).Value <> "" Then
+                    If excelApp.ActiveWorkbook.Sheets(Hoja).Cells(x, 9).Text <> "" Then
                         MsgBox("La columna Factor ya tiene datos, verifique.")
                     End If
                 End If

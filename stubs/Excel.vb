@@ -656,7 +656,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
     End Class
 
-    ''' <summary>The workbook's window: Visible, and Zoom of the active sheet.</summary>
+    ''' <summary>The workbook's window: Visible, and Zoom of the active sheet (10 to 400, as Excel takes).</summary>
     Public Class Window
         Private ReadOnly WB As Workbook
         Friend Sub New(wb As Workbook)
@@ -668,6 +668,7 @@ Namespace Microsoft.Office.Interop.Excel
                 Return WB.Act.XS.SheetView.ZoomScale
             End Get
             Set(value As Object)
+                If CInt(value) < 10 Or CInt(value) > 400 Then Throw Application.Fail("No se puede asignar la propiedad Zoom de la clase Window")
                 WB.Act.XS.SheetView.ZoomScale = CInt(value)
             End Set
         End Property

@@ -286,6 +286,36 @@ Public Class ElectricalTests
     End Sub
 
     <Fact>
+    Public Sub CuantificarPlanta_UnAnchoNumericoSeConservaYSeAvisa()
+        Using w As New World(Sub(wb)
+                                 Libro({T})(wb)
+                                 wb.Worksheet("A1").Cell("F21").Value = 5
+                             End Sub, drawing:="", picks:="point 0,0" & vbLf & "point 10,0")
+            Dim f = Abrir(w)
+            Assert.EndsWith("La columna Ancho ya tiene datos, verifique.", Dialogs.Run(Sub() f.btnCuantificarPlanta.PerformClick()).Single())
+            Using s = w.Saved()
+                Assert.Equal({"T-5", "5", "T-5", ""}, {s.Worksheet("A1").Cell("D21").GetString(), s.Worksheet("A1").Cell("F21").GetString(),
+                                                       s.Worksheet("A3").Cell("D21").GetString(), s.Worksheet("A3").Cell("F21").GetString()})
+            End Using
+            Assert.Equal("6", f.txtCedulaConsecutivo.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CuantificarAltura_EnVariosPuntos_MuestraElSiguienteConsecutivo_YEscNoLoCambia()
+        Using w As New World(Libro({T}), drawing:="", picks:="point 5,5" & vbLf & "point 6,6" & vbLf & "cancel")
+            Dim f = Abrir(w)
+            f.txtAlturaTuberia.Text = "2.5"
+            f.CmbCuantificar.Text = "Varios"
+            Haz(Sub() f.btnCuantificarAltura.PerformClick())
+            Assert.Contains(";mtext;GD-T;255,0,0;visible;6,6;30;T-6 (2.5)", Plano(w))
+            Assert.Equal("7", f.txtCedulaConsecutivo.Text)
+            Haz(Sub() f.btnCuantificarAltura.PerformClick())
+            Assert.Equal("7", f.txtCedulaConsecutivo.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CuantificarAltura_RotulaElPuntoConSuCirculo_YEscribeLaAltura()
         Using w As New World(Libro({T}), drawing:="", picks:="point 5,5")
             Dim f = Abrir(w)

@@ -203,7 +203,7 @@ Public Class FormLibreTests
                                      ws.Cell(20, 4).Value = "A-900" ' rows 19-20 are not read
                                      ws.Cell(70, 4).Value = "A-500" ' nor the rows between blocks
                                      ws.Cell(90, 4).Value = "B-60"  ' another prefix
-                                     ws.Cell(81, 6).Value = "x"     ' Ancho already filled
+                                     ws.Cell(81, 6).Value = 5       ' Ancho already filled
                                  End Sub, drawing:="", picks:=Triangulo)
             Dim f = Abrir()
             ElegirColor(f, "255,0,0")
@@ -214,7 +214,7 @@ Public Class FormLibreTests
             Assert.EndsWith("La columna Ancho ya tiene datos, verifique.", seen(0))
             Assert.Equal("46", f.TxtConsecutivo.Text)
             Dim ws = world.Saved().Worksheet("Hoja1")
-            Assert.Equal({"plano.txt", "A-45", "7", "x"}, {ws.Cell(81, 3).GetString(), ws.Cell(81, 4).GetString(), ws.Cell(81, 5).GetString(), ws.Cell(81, 6).GetString()})
+            Assert.Equal({"plano.txt", "A-45", "7", "5"}, {ws.Cell(81, 3).GetString(), ws.Cell(81, 4).GetString(), ws.Cell(81, 5).GetString(), ws.Cell(81, 6).GetString()})
             Assert.True(ws.Cell(65, 4).IsEmpty() AndAlso ws.Cell(71, 4).IsEmpty())
         End Using
 

@@ -89,11 +89,13 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Public Sub HojaZoomSetsTheZoomFromTheActiveSheetOn()
+    Public Sub HojaZoomSetsTheZoomFromTheActiveSheetOnAndCancelChangesNothing()
         Using world As New World(Sub(wb)
             For Each n In {"S1", "S2", "S3"} : wb.AddWorksheet(n) : Next
         End Sub)
             world.Book.Sheets("S2").Activate()
+            Dialogs.Run(Sub() World.Click("BtnZoom"))
+            Assert.Equal({100, 100, 100}, world.Saved().Worksheets.Select(Function(w) w.SheetView.ZoomScale))
             Dialogs.Run(Sub() World.Click("BtnZoom"), "text:150")
             Dim saved = world.Saved()
             Assert.Equal({100, 150, 150}, saved.Worksheets.Select(Function(w) w.SheetView.ZoomScale))
