@@ -89,6 +89,8 @@ Public Module ProcessModule
         Try
             acadApp = Marshal.GetActiveObject("AutoCAD.Application")
         Catch ex As Exception
+            acadApp = Nothing
+            acadDoc = Nothing
             Logger.LogError(ex, "Error al ejecutar aplicación de AUTOCAD")
             MsgBox("Ha ocurrido un error al inicializar la aplicación de AutoCAD, verifique que la aplicación esté abierta, consulte los logs para mayor información", vbCritical + vbOKOnly, "Grupo CYBETRA")
             Exit Sub
@@ -99,6 +101,7 @@ Public Module ProcessModule
             acadApp.WindowState = 3
             Logger.LogInfo("Aplicación y documento de AutoCAD referenciado exitosamente")
         Catch ex As Exception
+            acadDoc = Nothing
             Logger.LogError(ex, "Error al establecer documento AutoCAD")
             MsgBox("No hay un documento activo en AutoCAD. Abra un documento antes de continuar. Consulte los logs para mayor información", vbCritical + vbOKOnly, "Grupo CYBETRA")
         End Try
@@ -122,7 +125,10 @@ Public Module ProcessModule
 
         ReDim varPoint(1)
         conectarAutoCAD() 'referencia variables acadApp y acadDoc
-        If acadApp Is Nothing Or acadDoc Is Nothing Then Exit Sub
+        If acadApp Is Nothing Or acadDoc Is Nothing Then
+            DeOptimizeCode()
+            Exit Sub
+        End If
 
         EstablecerColorAcad(selectedColor.R, selectedColor.G, selectedColor.B)
 
@@ -224,7 +230,7 @@ ErrorPolilinea:
 
         If Not Double.TryParse(formActual.TxtEscalaDWG.Text, EscalaDWG) Then
             MsgBox("El valor de 'Escala DWG' no es un número válido.", vbCritical, "Error")
-            Return ' Salir del método si el valor no es un número válido
+            GoTo ErrorCuantificar ' Sin medir ni escribir: restaura Excel y vuelve a mostrar el formulario
         End If
         Dim areaEntEtiq As Double
         Select Case formActual.CmbCuantificar.SelectedItem.ToString
@@ -285,7 +291,10 @@ ErrorCuantificar:
         ReDim varPoint(1)
 
         conectarAutoCAD() 'referencia variables acadApp y acadDoc
-        If acadApp Is Nothing Or acadDoc Is Nothing Then Exit Sub
+        If acadApp Is Nothing Or acadDoc Is Nothing Then
+            DeOptimizeCode()
+            Exit Sub
+        End If
 
         EstablecerColorAcad(selectedColor.R, selectedColor.G, selectedColor.B)
 
@@ -318,10 +327,11 @@ ErrorCuantificar:
         Dim varPnto(2, 0) As Double
         i = 0
         ReDim ItemsSelected(i)
+        On Error GoTo ErroTipoEntidad
         Do While True
-            ' From the second pass on, an error raised by GetEntity or while reading the entity
-            ' jumps to ErroTipoEntidad. This ends picking, and the entities collected so far are
-            ' processed.
+            ' An error raised by GetEntity (Enter, Esc or a miss, the first pick included) or while
+            ' reading the entity jumps to ErroTipoEntidad. This ends picking, and the entities
+            ' collected so far are processed.
             acadApp.ActiveDocument.Utility.GetEntity(ItemsSelected(i), ep, "Seleccione un objeto:=")
 
             On Error GoTo ErroTipoEntidad
@@ -417,7 +427,10 @@ ErroTipoEntidad:
         ReDim varPoint(1)
 
         conectarAutoCAD() 'referencia variables acadApp y acadDoc
-        If acadApp Is Nothing Or acadDoc Is Nothing Then Exit Sub
+        If acadApp Is Nothing Or acadDoc Is Nothing Then
+            DeOptimizeCode()
+            Exit Sub
+        End If
 
         EstablecerColorAcad(selectedColor.R, selectedColor.G, selectedColor.B)
 
@@ -772,10 +785,12 @@ ErroTipoEntidad:
             ' The name must match exactly. Nothing is returned when no open workbook has that
             ' name.
             If Wb.Name = strName Then
+                DeOptimizeCode()
                 Return Wb
             End If
         Next Wb
 
+        DeOptimizeCode()
         Return Nothing
     End Function
     Public Sub Capturar_Croquis()

@@ -67,6 +67,12 @@ Public Class FormLibreTests
             Select(Function(r) r & ":" & ws.Cell(r, 3).GetString() & "|" & ws.Cell(r, 4).GetString() & "|" & ws.Cell(r, 5).GetString()).ToArray()
     End Function
 
+    ''' <summary>Screen updating, events and automatic calculation are back on.</summary>
+    Private Shared Sub ExcelRestaurado(world As World)
+        Assert.Equal({True, True}, {world.App.ScreenUpdating, world.App.EnableEvents})
+        Assert.Equal(Excel.XlCalculation.xlCalculationAutomatic, world.App.Calculation)
+    End Sub
+
     <Fact>
     Public Sub OpeningSetsTheCombosAndListsThePrefixesOfTheRowBlocks()
         Dim seen As New List(Of String)
@@ -189,9 +195,29 @@ Public Class FormLibreTests
 
             ' The scale is read after the picks: the polyline is drawn, but it gets no label and no row.
             Assert.Equal({"Error: El valor de 'Escala DWG' no es un número válido."}, Cuantificar(f, "P", escala:="x"))
+            Assert.True(f.Visible)
+            ExcelRestaurado(world)
             Assert.Empty(Etiquetas(world))
             Assert.Equal("1", f.TxtConsecutivo.Text)
             Assert.Empty(Filas(world))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WithAutoCadClosedCuantificarShowsItsMessageAndRestoresExcel()
+        Using world As New World(Libro(), drawing:="", picks:=Triangulo & Triangulo)
+            Dim f = Abrir()
+            ElegirColor(f, "255,0,0")
+            Assert.Empty(Cuantificar(f, "P"))
+            Autodesk.AutoCAD.Interop.AcadApplication.Stop() ' the user closes AutoCAD
+            For Each elementos In {"Unico", "Varios"}
+                Dialogs.Run(Sub() World.Click("BtnLibre"))
+                Dim seen = Cuantificar(f, "P", elementos:=elementos)
+                Assert.Single(seen)
+                Assert.Contains("verifique que la aplicación esté abierta", seen(0))
+                ExcelRestaurado(world)
+            Next
+            Assert.Equal({"21:plano.txt|P-1|7"}, Filas(world))
         End Using
     End Sub
 

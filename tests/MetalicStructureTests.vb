@@ -73,6 +73,16 @@ Public Class MetalicStructureTests
     End Sub
 
     <Fact>
+    Public Sub PickingADenominationLeavesExcelRestored()
+        Using world As New World(AddressOf Libro)
+            Dim f = Abrir()
+            Assert.Empty(Elegir(f, "HSS"))
+            Assert.Equal({True, True}, {world.App.ScreenUpdating, world.App.EnableEvents})
+            Assert.Equal(Excel.XlCalculation.xlCalculationAutomatic, world.App.Calculation)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PickingASizeShowsItsWeightAndPerimeter()
         Using world As New World(AddressOf Libro)
             Dim f = Abrir()
