@@ -378,9 +378,9 @@ ErroTipoEntidad:
 
                     Case "AcDbHatch"
                         MsgBox("No se puede obtener el perímetro de este elemento.")
-                        ' Exit For stops this entity and every later one, so none of them is
-                        ' labelled or written.
-                        Exit For
+                        ' Only this entity is left without label and row; the later ones are
+                        ' still made visible, labelled and written.
+                        Continue For
                     Case Else
                         Longitud_Poli = Math.Round(ItemsSelected(j).Length, decimales) * CDbl(formActual.TxtEscalaDWG.Text)
                 End Select
@@ -525,7 +525,7 @@ ErroTipoEntidad:
 
                     Case "AcDbHatch"
                         MsgBox("No se puede obtener el perímetro de este elemento.")
-                        Exit For
+                        Continue For
                     Case Else
                         Longitud_Poli = Math.Round(ItemsSelected(j).Length, decimales) * CDbl(formActual.TxtEscalaDWG.Text)
                 End Select

@@ -154,7 +154,7 @@ Public Class FormLibreTests
             Assert.True(f.Visible)
 
             Dim rotulos = Etiquetas(world)
-            Assert.Equal({"V-1 (1)", "V-2 (1)", "V-3 (1)", "V-4 (1)", "V-5 (1)", "V-6 (6)", "V-7 (3.14)", "V-8 (12)", "V-9 (14)", "V-10 (12.56)", "V-11 (7)"},
+            Assert.Equal({"V-1 (1)", "V-2 (1)", "V-3 (1)", "V-4 (1)", "V-5 (1)", "V-6 (6)", "V-7 (3.14)", "V-8 (12)", "V-9 (14)", "V-10 (12.56)", "V-11 (7)", "V-12 (6.28)"},
                          rotulos.Select(Function(m) m.TextString))
             ' Each label sits at the entity's own point: first vertex, centre, middle of the hatch, insertion points.
             Assert.Equal({"0,0", "10,10", "22,1.5", "30,0", "40,0"}, rotulos.Take(5).Select(Function(m) CType(m.InsertionPoint, Double())(0) & "," & CType(m.InsertionPoint, Double())(1)))
@@ -165,7 +165,9 @@ Public Class FormLibreTests
 
             Assert.Equal({"21:plano.txt|V-1|1", "22:plano.txt|V-2|1", "23:plano.txt|V-3|1", "24:plano.txt|V-4|1", "25:plano.txt|V-5|1",
                           "26:plano.txt|V-6|6", "27:plano.txt|V-7|3.14", "28:plano.txt|V-8|12", "29:plano.txt|V-9|14", "30:plano.txt|V-10|12.56",
-                          "31:plano.txt|V-11|7"}, Filas(world))
+                          "31:plano.txt|V-11|7", "32:plano.txt|V-12|6.28"}, Filas(world))
+            ' The entities picked after the hatch are shown again too.
+            Assert.All(Entidades(world), Sub(e) Assert.True(e.Visible))
         End Using
     End Sub
 
