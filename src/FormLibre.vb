@@ -227,9 +227,10 @@ Public Class FormLibre
                 If InStr(LongSelection, "-") = 0 Then
                     FormattedLabel = LongSelection
                 Else
-                    ' InStr is 1-based, so "ABC-12" gives 4 and Substring(0, 3) gives "ABC". A
-                    ' value starting with "-" yields an empty prefix.
-                    FormattedLabel = LongSelection.Substring(0, InStr(LongSelection, "-") - 1)
+                    ' InStrRev is 1-based and finds the last "-", the one before the number, so
+                    ' "ABC-12" gives 4 and Substring(0, 3) gives "ABC", and "A-B-3" gives "A-B". A
+                    ' value whose only "-" comes first, such as "-5", yields an empty prefix.
+                    FormattedLabel = LongSelection.Substring(0, InStrRev(LongSelection, "-") - 1)
                 End If
                 ' Items.Contains compares strings exactly, so prefixes differing only in case are
                 ' listed separately.

@@ -357,9 +357,9 @@ ErroTipoEntidad:
 
             ItemsSelected(j).Visible = True
             ' Copy leaves a duplicate on the entity's current layer, then the original is moved to
-            ' the layer named after the label combo.
+            ' the label's layer added above, where its label goes too.
             ItemsSelected(j).Copy()
-            ItemsSelected(j).Layer = "TELRANOR-" + formActual.CmbEtiqueta.Text
+            ItemsSelected(j).Layer = myObjectResum.Name
 
             Dim Longitud_Poli As Double, decimales As Integer, objResum As Object
 
@@ -508,7 +508,7 @@ ErroTipoEntidad:
 
             ItemsSelected(j).Visible = True
             ItemsSelected(j).Copy()
-            ItemsSelected(j).Layer = "TELRANOR-" + formActual.CmbEtiqueta.Text
+            ItemsSelected(j).Layer = myObjectResum.Name
 
             Dim Longitud_Poli As Double, decimales As Integer, objResum As Object
 
@@ -623,11 +623,11 @@ ErroTipoEntidad:
                     consecAltServ = excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value
                     h = 0
                 Else
-                    ' A label such as "A-12" splits into prefix "A" and number 12. The part after
-                    ' the first "-" is converted with CInt. A label without "-" counts as number
-                    ' 0.
-                    consecAltServ = Left(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, InStr(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, "-") - 1)
-                    h = CInt(Right(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, Len(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value) - InStr(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, "-")))
+                    ' A label such as "A-12" splits into prefix "A" and number 12, and "A-B-3"
+                    ' into "A-B" and 3. The part after the last "-" is converted with CInt. A
+                    ' label without "-" counts as number 0.
+                    consecAltServ = Left(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, InStrRev(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, "-") - 1)
+                    h = CInt(Right(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, Len(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value) - InStrRev(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, "-")))
                 End If
                 If ultConsecutivo < h And formActual.CmbEtiqueta.Text = consecAltServ Then
                     ultConsecutivo = h

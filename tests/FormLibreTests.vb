@@ -224,6 +224,22 @@ Public Class FormLibreTests
     End Sub
 
     <Fact>
+    Public Sub APrefixWithADashIsListedNumberedAndQuantified()
+        Using world As New World(Libro("D21=A-B-1", "D22=A-B-2", "D23=A-1"), drawing:=Plano, picks:=Triangulo & "select 1,2")
+            Dim f = Abrir()
+            Assert.Equal({"A-B", "A"}, f.CmbEtiqueta.Items.Cast(Of String)())
+            Assert.Empty(Dialogs.Run(Sub() f.CmbEtiqueta.Text = "A-B"))
+            Assert.Equal("3", f.TxtConsecutivo.Text)
+            ExcelRestaurado(world)
+            ElegirColor(f, "255,0,0")
+            Assert.Empty(Cuantificar(f, "A-B"))
+            Assert.Empty(Cuantificar(f, "A-B", elementos:="Varios"))
+            Assert.Equal({"24:plano.txt|A-B-3|7", "25:plano.txt|A-B-4|7", "26:plano.txt|A-B-5|6.28"}, Filas(world).Skip(3))
+            Assert.All(Entidades(world), Sub(e) Assert.True(e.Visible))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RowsGoToTheFirstFreeRowOfTheBlocksAndNumbersFollowThePrefix()
         Using world As New World(Sub(wb)
                                      Dim ws = wb.AddWorksheet("Hoja1")
