@@ -89,6 +89,8 @@ Public Module ProcessModule
         Try
             acadApp = Marshal.GetActiveObject("AutoCAD.Application")
         Catch ex As Exception
+            acadApp = Nothing
+            acadDoc = Nothing
             Logger.LogError(ex, "Error al ejecutar aplicación de AUTOCAD")
             MsgBox("Ha ocurrido un error al inicializar la aplicación de AutoCAD, verifique que la aplicación esté abierta, consulte los logs para mayor información", vbCritical + vbOKOnly, "Grupo CYBETRA")
             Exit Sub
@@ -99,6 +101,7 @@ Public Module ProcessModule
             acadApp.WindowState = 3
             Logger.LogInfo("Aplicación y documento de AutoCAD referenciado exitosamente")
         Catch ex As Exception
+            acadDoc = Nothing
             Logger.LogError(ex, "Error al establecer documento AutoCAD")
             MsgBox("No hay un documento activo en AutoCAD. Abra un documento antes de continuar. Consulte los logs para mayor información", vbCritical + vbOKOnly, "Grupo CYBETRA")
         End Try
@@ -122,7 +125,10 @@ Public Module ProcessModule
 
         ReDim varPoint(1)
         conectarAutoCAD() 'referencia variables acadApp y acadDoc
-        If acadApp Is Nothing Or acadDoc Is Nothing Then Exit Sub
+        If acadApp Is Nothing Or acadDoc Is Nothing Then
+            DeOptimizeCode()
+            Exit Sub
+        End If
 
         EstablecerColorAcad(selectedColor.R, selectedColor.G, selectedColor.B)
 
@@ -224,7 +230,7 @@ ErrorPolilinea:
 
         If Not Double.TryParse(formActual.TxtEscalaDWG.Text, EscalaDWG) Then
             MsgBox("El valor de 'Escala DWG' no es un número válido.", vbCritical, "Error")
-            Return ' Salir del método si el valor no es un número válido
+            GoTo ErrorCuantificar ' Sin medir ni escribir: restaura Excel y vuelve a mostrar el formulario
         End If
         Dim areaEntEtiq As Double
         Select Case formActual.CmbCuantificar.SelectedItem.ToString
@@ -285,7 +291,10 @@ ErrorCuantificar:
         ReDim varPoint(1)
 
         conectarAutoCAD() 'referencia variables acadApp y acadDoc
-        If acadApp Is Nothing Or acadDoc Is Nothing Then Exit Sub
+        If acadApp Is Nothing Or acadDoc Is Nothing Then
+            DeOptimizeCode()
+            Exit Sub
+        End If
 
         EstablecerColorAcad(selectedColor.R, selectedColor.G, selectedColor.B)
 
@@ -318,10 +327,11 @@ ErrorCuantificar:
         Dim varPnto(2, 0) As Double
         i = 0
         ReDim ItemsSelected(i)
+        On Error GoTo ErroTipoEntidad
         Do While True
-            ' From the second pass on, an error raised by GetEntity or while reading the entity
-            ' jumps to ErroTipoEntidad. This ends picking, and the entities collected so far are
-            ' processed.
+            ' An error raised by GetEntity (Enter, Esc or a miss, the first pick included) or while
+            ' reading the entity jumps to ErroTipoEntidad. This ends picking, and the entities
+            ' collected so far are processed.
             acadApp.ActiveDocument.Utility.GetEntity(ItemsSelected(i), ep, "Seleccione un objeto:=")
 
             On Error GoTo ErroTipoEntidad
@@ -347,9 +357,9 @@ ErroTipoEntidad:
 
             ItemsSelected(j).Visible = True
             ' Copy leaves a duplicate on the entity's current layer, then the original is moved to
-            ' the layer named after the label combo.
+            ' the label's layer added above, where its label goes too.
             ItemsSelected(j).Copy()
-            ItemsSelected(j).Layer = "TELRANOR-" + formActual.CmbEtiqueta.Text
+            ItemsSelected(j).Layer = myObjectResum.Name
 
             Dim Longitud_Poli As Double, decimales As Integer, objResum As Object
 
@@ -368,9 +378,9 @@ ErroTipoEntidad:
 
                     Case "AcDbHatch"
                         MsgBox("No se puede obtener el perímetro de este elemento.")
-                        ' Exit For stops this entity and every later one, so none of them is
-                        ' labelled or written.
-                        Exit For
+                        ' Only this entity is left without label and row; the later ones are
+                        ' still made visible, labelled and written.
+                        Continue For
                     Case Else
                         Longitud_Poli = Math.Round(ItemsSelected(j).Length, decimales) * CDbl(formActual.TxtEscalaDWG.Text)
                 End Select
@@ -417,7 +427,10 @@ ErroTipoEntidad:
         ReDim varPoint(1)
 
         conectarAutoCAD() 'referencia variables acadApp y acadDoc
-        If acadApp Is Nothing Or acadDoc Is Nothing Then Exit Sub
+        If acadApp Is Nothing Or acadDoc Is Nothing Then
+            DeOptimizeCode()
+            Exit Sub
+        End If
 
         EstablecerColorAcad(selectedColor.R, selectedColor.G, selectedColor.B)
 
@@ -495,7 +508,7 @@ ErroTipoEntidad:
 
             ItemsSelected(j).Visible = True
             ItemsSelected(j).Copy()
-            ItemsSelected(j).Layer = "TELRANOR-" + formActual.CmbEtiqueta.Text
+            ItemsSelected(j).Layer = myObjectResum.Name
 
             Dim Longitud_Poli As Double, decimales As Integer, objResum As Object
 
@@ -512,7 +525,7 @@ ErroTipoEntidad:
 
                     Case "AcDbHatch"
                         MsgBox("No se puede obtener el perímetro de este elemento.")
-                        Exit For
+                        Continue For
                     Case Else
                         Longitud_Poli = Math.Round(ItemsSelected(j).Length, decimales) * CDbl(formActual.TxtEscalaDWG.Text)
                 End Select
@@ -610,11 +623,11 @@ ErroTipoEntidad:
                     consecAltServ = excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value
                     h = 0
                 Else
-                    ' A label such as "A-12" splits into prefix "A" and number 12. The part after
-                    ' the first "-" is converted with CInt. A label without "-" counts as number
-                    ' 0.
-                    consecAltServ = Left(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, InStr(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, "-") - 1)
-                    h = CInt(Right(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, Len(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value) - InStr(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, "-")))
+                    ' A label such as "A-12" splits into prefix "A" and number 12, and "A-B-3"
+                    ' into "A-B" and 3. The part after the last "-" is converted with CInt. A
+                    ' label without "-" counts as number 0.
+                    consecAltServ = Left(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, InStrRev(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, "-") - 1)
+                    h = CInt(Right(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, Len(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value) - InStrRev(excelApp.ActiveWorkbook.ActiveSheet.Cells(x, 4).Value, "-")))
                 End If
                 If ultConsecutivo < h And formActual.CmbEtiqueta.Text = consecAltServ Then
                     ultConsecutivo = h
@@ -772,10 +785,12 @@ ErroTipoEntidad:
             ' The name must match exactly. Nothing is returned when no open workbook has that
             ' name.
             If Wb.Name = strName Then
+                DeOptimizeCode()
                 Return Wb
             End If
         Next Wb
 
+        DeOptimizeCode()
         Return Nothing
     End Function
     Public Sub Capturar_Croquis()

@@ -67,6 +67,12 @@ Public Class FormLibreTests
             Select(Function(r) r & ":" & ws.Cell(r, 3).GetString() & "|" & ws.Cell(r, 4).GetString() & "|" & ws.Cell(r, 5).GetString()).ToArray()
     End Function
 
+    ''' <summary>Screen updating, events and automatic calculation are back on.</summary>
+    Private Shared Sub ExcelRestaurado(world As World)
+        Assert.Equal({True, True}, {world.App.ScreenUpdating, world.App.EnableEvents})
+        Assert.Equal(Excel.XlCalculation.xlCalculationAutomatic, world.App.Calculation)
+    End Sub
+
     <Fact>
     Public Sub OpeningSetsTheCombosAndListsThePrefixesOfTheRowBlocks()
         Dim seen As New List(Of String)
@@ -148,7 +154,7 @@ Public Class FormLibreTests
             Assert.True(f.Visible)
 
             Dim rotulos = Etiquetas(world)
-            Assert.Equal({"V-1 (1)", "V-2 (1)", "V-3 (1)", "V-4 (1)", "V-5 (1)", "V-6 (6)", "V-7 (3.14)", "V-8 (12)", "V-9 (14)", "V-10 (12.56)", "V-11 (7)"},
+            Assert.Equal({"V-1 (1)", "V-2 (1)", "V-3 (1)", "V-4 (1)", "V-5 (1)", "V-6 (6)", "V-7 (3.14)", "V-8 (12)", "V-9 (14)", "V-10 (12.56)", "V-11 (7)", "V-12 (6.28)"},
                          rotulos.Select(Function(m) m.TextString))
             ' Each label sits at the entity's own point: first vertex, centre, middle of the hatch, insertion points.
             Assert.Equal({"0,0", "10,10", "22,1.5", "30,0", "40,0"}, rotulos.Take(5).Select(Function(m) CType(m.InsertionPoint, Double())(0) & "," & CType(m.InsertionPoint, Double())(1)))
@@ -159,7 +165,9 @@ Public Class FormLibreTests
 
             Assert.Equal({"21:plano.txt|V-1|1", "22:plano.txt|V-2|1", "23:plano.txt|V-3|1", "24:plano.txt|V-4|1", "25:plano.txt|V-5|1",
                           "26:plano.txt|V-6|6", "27:plano.txt|V-7|3.14", "28:plano.txt|V-8|12", "29:plano.txt|V-9|14", "30:plano.txt|V-10|12.56",
-                          "31:plano.txt|V-11|7"}, Filas(world))
+                          "31:plano.txt|V-11|7", "32:plano.txt|V-12|6.28"}, Filas(world))
+            ' The entities picked after the hatch are shown again too.
+            Assert.All(Entidades(world), Sub(e) Assert.True(e.Visible))
         End Using
     End Sub
 
@@ -189,9 +197,45 @@ Public Class FormLibreTests
 
             ' The scale is read after the picks: the polyline is drawn, but it gets no label and no row.
             Assert.Equal({"Error: El valor de 'Escala DWG' no es un número válido."}, Cuantificar(f, "P", escala:="x"))
+            Assert.True(f.Visible)
+            ExcelRestaurado(world)
             Assert.Empty(Etiquetas(world))
             Assert.Equal("1", f.TxtConsecutivo.Text)
             Assert.Empty(Filas(world))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WithAutoCadClosedCuantificarShowsItsMessageAndRestoresExcel()
+        Using world As New World(Libro(), drawing:="", picks:=Triangulo & Triangulo)
+            Dim f = Abrir()
+            ElegirColor(f, "255,0,0")
+            Assert.Empty(Cuantificar(f, "P"))
+            Autodesk.AutoCAD.Interop.AcadApplication.Stop() ' the user closes AutoCAD
+            For Each elementos In {"Unico", "Varios"}
+                Dialogs.Run(Sub() World.Click("BtnLibre"))
+                Dim seen = Cuantificar(f, "P", elementos:=elementos)
+                Assert.Single(seen)
+                Assert.Contains("verifique que la aplicación esté abierta", seen(0))
+                ExcelRestaurado(world)
+            Next
+            Assert.Equal({"21:plano.txt|P-1|7"}, Filas(world))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub APrefixWithADashIsListedNumberedAndQuantified()
+        Using world As New World(Libro("D21=A-B-1", "D22=A-B-2", "D23=A-1"), drawing:=Plano, picks:=Triangulo & "select 1,2")
+            Dim f = Abrir()
+            Assert.Equal({"A-B", "A"}, f.CmbEtiqueta.Items.Cast(Of String)())
+            Assert.Empty(Dialogs.Run(Sub() f.CmbEtiqueta.Text = "A-B"))
+            Assert.Equal("3", f.TxtConsecutivo.Text)
+            ExcelRestaurado(world)
+            ElegirColor(f, "255,0,0")
+            Assert.Empty(Cuantificar(f, "A-B"))
+            Assert.Empty(Cuantificar(f, "A-B", elementos:="Varios"))
+            Assert.Equal({"24:plano.txt|A-B-3|7", "25:plano.txt|A-B-4|7", "26:plano.txt|A-B-5|6.28"}, Filas(world).Skip(3))
+            Assert.All(Entidades(world), Sub(e) Assert.True(e.Visible))
         End Using
     End Sub
 
