@@ -878,9 +878,9 @@ enMassage:
                         BuscandoDatos(acadDoc.Name, ctN, perfil & "-" & conteo, datos)
                     Case "AcDbHatch"
                         MsgBox("No se puede obtener el perimetro de este elemento.")
-                        ' Exit For also stops measuring and labelling the objects picked after a
-                        ' hatch.
-                        Exit For
+                        ' The hatch is neither labelled nor counted; the objects picked after it
+                        ' still are.
+                        Continue For
                     Case Else
                         ctN = ent2(itFind).Length
                         BuscandoDatos(acadDoc.Name, ctN, perfil & "-" & conteo, datos)

@@ -342,4 +342,16 @@ Public Class ElectricalTests
             Assert.Equal({"10", "20", "30"}, GenPre(w, "A9", "A10", "A11"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CuantificarPlanta_PorObjetos_UnaTramaNoDejaOcultosLosSiguientes()
+        Using w As New World(Libro({T}), drawing:="hatch;0;0,0;10,0;10,10" & vbLf & "polyline;0;0,0;30,40", picks:="entity 1 5,5" & vbLf & "entity 2 15,20")
+            Dim f = Abrir(w)
+            f.CmbCuantificar.Text = "Objetos"
+            Assert.EndsWith("No se puede obtener el perimetro de este elemento.", Dialogs.Run(Sub() f.btnCuantificarPlanta.PerformClick()).Single())
+            Assert.Contains("2;polyline;GD-T;255,0,0;visible;0,0;30,40", Plano(w))
+            Assert.Contains(";mtext;GD-T;255,0,0;visible;15,20;30;T-5", Plano(w))
+            Assert.Equal("6", f.txtCedulaConsecutivo.Text)
+        End Using
+    End Sub
 End Class
