@@ -58,10 +58,10 @@ Public Class FormAuxiliarForm2
                 With .ActiveSheet
                     X_sheet = .Name
                 End With
-                ' Case-insensitive substring match, and the last matching item wins; for example,
-                ' typing "pvc" with two PVC entries selects the later one.
+                ' The list item equal to the text, in any case, gives the key searched; text that
+                ' is no item is searched as typed.
                 For Each item In ComboBox1.Items
-                    If item.ToLower().Contains(ComboBox1.Text.ToLower()) Then
+                    If item.ToLower() = ComboBox1.Text.ToLower() Then
                         X_Item = item.ToString
                     End If
                 Next

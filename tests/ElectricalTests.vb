@@ -354,4 +354,20 @@ Public Class ElectricalTests
             Assert.Equal("6", f.txtCedulaConsecutivo.Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SelectorDeDuctos_ElegirUnaClaveContenidaEnOtraPosteriorPoneSuCodigo()
+        Using w As New World(Sub(wb)
+                                 Libro({T})(wb)
+                                 wb.Worksheet("listas").Cell("AD3").Value = "TUBO 10"
+                                 wb.Worksheet("listas").Cell("AE3").Value = "D-110"
+                             End Sub)
+            Dim f = Abrir(w)
+            Haz(Sub() Handler(f, "CeCodigo_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+            Dim f2 = Application.OpenForms.OfType(Of FormAuxiliarForm2)().Single()
+            f2.ComboBox1.SelectedIndex = 0
+            Haz(Sub() Handler(f2, "ComboBox1_KeyDown", New KeyEventArgs(Keys.Enter)))
+            Assert.Equal("D-100", f.txtCedulaCodigo.Text)
+        End Using
+    End Sub
 End Class
