@@ -199,6 +199,7 @@ Module ElectricalInstallationModule
         ' numeric check.
         If formIER.txtAlturaTuberia.Text <> "" And IsNumeric(formIER.txtAlturaTuberia.Text) = True Then
             Dim intOcultas As Integer = 0
+            Dim hallada As Boolean = False
             Dim s As Excel.Worksheet
             For Each h In Libro.Worksheets
                 With Libro.Sheets(h.Name)
@@ -217,12 +218,13 @@ Module ElectricalInstallationModule
                         intOcultas = intOcultas - 1
                         If h.Name = formIER.txtHojaExcelLimpia.Text Then
                             ' Runs when the walk reaches the sheet named in the clean-sheet field.
+                            hallada = True
                             AlturaIER(formIER.txtCedulaEtiqueta.Text, formIER.txtCedulaConsecutivo.Text, formIER.txtAlturaTuberia.Text, ieArregloDat)
                             formIER.txtCedulaConsecutivo.Text = formIER.txtCedulaConsecutivo.Text + 1
                         Else
                             ' The warning appears only on the last visible sheet, and only when
-                            ' the clean-sheet field is empty.
-                            If intOcultas = 0 And formIER.txtHojaExcelLimpia.Text = "" Then
+                            ' no visible sheet before it was named as the clean-sheet field.
+                            If intOcultas = 0 And Not hallada Then
                                 MsgBox("En el archivo de Excel no hay una hoja con el nombre " & vbNewLine & "indicado en el campo (Hoja de Excel limpia), cree" & vbNewLine & "una hoja limpia con el mismo nombre del campo.")
                             End If
                         End If
@@ -242,11 +244,16 @@ Module ElectricalInstallationModule
     Public Sub AlturaIER(perfil As String, conteo As Integer, altura As Double, datos() As Double)
         OptimizeCode()
         conectarAutoCAD()
+        If acadApp Is Nothing Or acadDoc Is Nothing Then
+            ' Nothing placed: back one, as at errores, since the caller advances it.
+            formIER.txtCedulaConsecutivo.Text = formIER.txtCedulaConsecutivo.Text - 1
+            DeOptimizeCode()
+            Exit Sub
+        End If
         Dim NewLayer As Object
         Dim acadLayo As Object
         acadLayo = acadDoc.ActiveLayout
         conectarAutoCAD()
-        If acadApp Is Nothing Or acadDoc Is Nothing Then Exit Sub
         EstablecerColorAcad(ierColorR, ierColorG, ierColorB)
         acadLayo = acadDoc.ActiveLayout
         Dim wbLibro As Object
@@ -752,6 +759,11 @@ errores:
         Dim arr(2, 0) As Double
 
         conectarAutoCAD()
+        If acadApp Is Nothing Or acadDoc Is Nothing Then
+            ' Nothing placed: back one, as after the objects, since the caller advances it.
+            formIER.txtCedulaConsecutivo.Text = formIER.txtCedulaConsecutivo.Text - 1
+            Exit Sub
+        End If
         EstablecerColorAcad(ierColorR, ierColorG, ierColorB)
 
         acadLayo = acadDoc.ActiveLayout

@@ -247,6 +247,7 @@ Public Class FormInstalacionesElectricas
     Private Sub CommandButton7_Click(sender As Object, e As EventArgs) Handles btnCuantificarPlanta.Click
         Try
             Dim i As Integer
+            Dim hallada As Boolean = False
             Dim wsheet As Object
             Dim wb As Object
 
@@ -261,7 +262,7 @@ Public Class FormInstalacionesElectricas
             ' i starts as the number of visible sheets. The next loop counts it down, so i = 0
             ' marks the last visible sheet visited.
             i = 0
-            For Each wsheet In wb.Sheets
+            For Each wsheet In wb.Worksheets
                 If wb.Sheets(wsheet.Name).Visible = True Then
                     i = i + 1
                 End If
@@ -276,6 +277,7 @@ Public Class FormInstalacionesElectricas
                     i = i - 1
 
                     If wsheet.Name = txtHojaExcelLimpia.Text Then
+                        hallada = True
                         ElectricalInstallationModule.SiguientePuntoIER(txtCedulaEtiqueta.Text, CInt(txtCedulaConsecutivo.Text), ElectricalInstallationModule.ieArregloDat)
                         ' VB converts the text to a number before adding, so "7" becomes "8", not
                         ' "71". The consecutive advances once for each point placed.
@@ -283,9 +285,9 @@ Public Class FormInstalacionesElectricas
                     Else
                         'Le mostramos un mensaje de error si no hay una hoja bajo el nombre de hoja limpia en el campo
                         'txtHojaExcelLimpia
-                        If i = 0 And txtHojaExcelLimpia.Text = "" Then
+                        If i = 0 And Not hallada Then
                             ' This message appears only on the last visible sheet, and only when
-                            ' the sheet-name field is empty.
+                            ' no visible sheet before it was named as the field.
                             MsgBox("En el archivo de Excel no hay una hoja con el nombre " & vbNewLine &
                                     "indicado en el campo (Hoja de Excel limpia), cree" & vbNewLine &
                                     "una hoja limpia con el mismo nombre del campo.")

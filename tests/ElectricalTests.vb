@@ -370,4 +370,24 @@ Public Class ElectricalTests
             Assert.Equal("D-100", f.txtCedulaCodigo.Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Cuantificar_SinHojaLimpiaAvisa_YSinAutoCADSoloLoDice()
+        Using w As New World(Libro({T}))
+            Dim f = Abrir(w)
+            f.txtAlturaTuberia.Text = "2.5"
+            f.txtHojaExcelLimpia.Text = "Limpia"
+            Dim aviso = "En el archivo de Excel no hay una hoja con el nombre " & vbNewLine & "indicado en el campo (Hoja de Excel limpia), cree" & vbNewLine & "una hoja limpia con el mismo nombre del campo."
+            Assert.EndsWith(aviso, Dialogs.Run(Sub() f.btnCuantificarPlanta.PerformClick()).Single())
+            Assert.EndsWith(aviso, Dialogs.Run(Sub() f.btnCuantificarAltura.PerformClick()).Single())
+            ' AutoCAD not started in this Excel session: only its message, and nothing counted.
+            ProcessModule.acadApp = Nothing
+            ProcessModule.acadDoc = Nothing
+            f.txtHojaExcelLimpia.Text = "X"
+            For Each boton In {f.btnCuantificarAltura, f.btnCuantificarPlanta}
+                Assert.StartsWith("Grupo CYBETRA: Ha ocurrido un error al inicializar la aplicación de AutoCAD", Dialogs.Run(Sub() boton.PerformClick()).Single())
+                Assert.Equal({"5", "True"}, {f.txtCedulaConsecutivo.Text, w.App.ScreenUpdating.ToString()})
+            Next
+        End Using
+    End Sub
 End Class
