@@ -76,6 +76,7 @@ Public Class FormInstalacionesElectricas
         Try
             ElectricalInstallationModule.DesConcepto("a")
         Catch ex As Exception
+            ProcessModule.DeOptimizeCode()
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show("Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -87,6 +88,7 @@ Public Class FormInstalacionesElectricas
             myForm.Show()
             ElectricalInstallationModule.DesConcepto("a")
         Catch ex As Exception
+            ProcessModule.DeOptimizeCode()
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show("Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -95,6 +97,7 @@ Public Class FormInstalacionesElectricas
         Try
             ElectricalInstallationModule.DesConcepto("e")
         Catch ex As Exception
+            ProcessModule.DeOptimizeCode()
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show("Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -172,6 +175,7 @@ Public Class FormInstalacionesElectricas
             txtCedulaEtiqueta.Text = Trim(txtCedulaEtiqueta.Text)
             ElectricalInstallationModule.CuantificarAltura()
         Catch ex As Exception
+            ProcessModule.DeOptimizeCode()
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show("Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -307,6 +311,7 @@ Public Class FormInstalacionesElectricas
             AppActivate(ProcessModule.excelApp.Caption)
 
         Catch ex As Exception
+            ProcessModule.DeOptimizeCode()
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show("Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -383,6 +388,7 @@ Public Class FormInstalacionesElectricas
             ElectricalInstallationModule.DesConcepto("e")
             ProcessModule.DeOptimizeCode()
         Catch ex As Exception
+            ProcessModule.DeOptimizeCode()
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show("Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

@@ -390,4 +390,28 @@ Public Class ElectricalTests
             Next
         End Using
     End Sub
+
+    <Fact>
+    Public Sub UnErrorAlCuantificarOAlBuscarElConcepto_DevuelveExcelASuEstado()
+        Dim restaurado = Sub(w As World) Assert.Equal({True, True}, {w.App.ScreenUpdating, w.App.EnableEvents})
+        Using w As New World(Libro({T}))
+            Dim f = Abrir(w)
+            f.txtCedulaConsecutivo.Text = "x"
+            For Each boton In {f.btnCuantificarPlanta, f.btnCuantificarAltura}
+                f.txtAlturaTuberia.Text = "2.5"
+                Assert.StartsWith("Error desconocido (!)", Dialogs.Run(Sub() boton.PerformClick()).Single())
+                restaurado(w)
+            Next
+        End Using
+        Using w As New World(Sub(wb)
+                                 Libro({T})(wb)
+                                 wb.Worksheets.Delete("CatGeneral")
+                             End Sub)
+            ElectricalInstallationModule.arregloCe = Nothing
+            Dialogs.Run(Sub() World.Click("BtnInstalaciones"))
+            Dim f = CuantificadorGDRibbon.myFormInstalacionElectrica
+            Assert.StartsWith("Error desconocido (!)", Dialogs.Run(Sub() Handler(f, "CeCodigo_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))).Single())
+            restaurado(w)
+        End Using
+    End Sub
 End Class
