@@ -74,7 +74,8 @@ Module ElectricalInstallationModule
         totalDat = ActSht.Cells(ActSht.Rows.Count, "B")
         totalHoja = totalDat.End(Excel.XlDirection.xlUp).Row
         For i = 2 To totalHoja
-            If ActSht.Cells(i, 2).Value = buscaCod Then
+            ' By its text: a numeric code's Value compared with text such as "D-100" raises.
+            If ActSht.Cells(i, 2).Text = buscaCod Then
                 formIER.lblDescripcion.Text = buscaCod & vbNewLine & ActSht.Cells(i, 3).Value
                 ' Setting i to the limit ends the loop after the first match.
                 i = totalHoja

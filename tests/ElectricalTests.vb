@@ -257,6 +257,21 @@ Public Class ElectricalTests
     End Sub
 
     <Fact>
+    Public Sub Descripcion_ConUnCodigoNumericoEnCatGeneral_BuscaYAvisaSinError()
+        Using w As New World(Sub(wb)
+                                 Libro({T})(wb)
+                                 wb.Worksheet("CatGeneral").Cell("B6").Value = 1001
+                                 wb.Worksheet("CatGeneral").Cell("C6").Value = "Registro"
+                             End Sub)
+            Dim f = Abrir(w)
+            f.txtCableCodigo.Text = "1001"
+            Assert.Equal("1001" & vbNewLine & "Registro", f.lblDescripcion.Text)
+            Haz(Sub() f.txtCableCodigo.Text = "Z-9")
+            Assert.Equal("No se encontro el codigo en la base de datos (CatGeneral).", f.lblDescripcion.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CuantificarPlanta_RotulaLaPolilinea_EscribeFilas_CopiaLaHojaLimpia_YAvanza()
         Using w As New World(Libro({T}), drawing:="", picks:="point 0,0" & vbLf & "point 10,0" & vbLf & "point 10,10")
             Dim f = Abrir(w)
