@@ -639,9 +639,8 @@ errores:
     End Sub
 
     ''' <summary>
-    ''' Same split as EditarCa with an empty replacement, then the doubled comma left behind is
-    ''' collapsed. Example: ",A,B,C," with posicion 2 gives ",A,,C," and then ",A,C,". Replace
-    ''' collapses every ",," in the string, not only the one at posicion.
+    ''' Same split as EditarCa, with the replacement but not the comma after it. Example: ",A,B,C,"
+    ''' with posicion 2 and "" gives ",A," &amp; "C," = ",A,C,"; empty items elsewhere are kept.
     ''' </summary>
     Public Function EliminarCa(cadena As String, nuevaCadena As String, posicion As Integer) As String
         OptimizeCode()
@@ -666,7 +665,7 @@ errores:
         s1 = Right(cadena, Len(cadena) - p2)
         s2 = Right(cadena, Len(cadena) - p2)
 
-        EliminarCa = Replace(s & nuevaCadena & "," & s1, ",,", ",")
+        EliminarCa = s & nuevaCadena & s1
         DeOptimizeCode()
     End Function
 

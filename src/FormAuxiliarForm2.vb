@@ -34,6 +34,7 @@ Public Class FormAuxiliarForm2
             ComboBox1.DropDownStyle = ComboBoxStyle.DropDown
             DeOptimizeCode()
         Catch ex As Exception
+            DeOptimizeCode()
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show($"Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -104,6 +105,7 @@ Public Class FormAuxiliarForm2
             ComboBox1.Select()
             DeOptimizeCode()
         Catch ex As Exception
+            DeOptimizeCode()
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show($"Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

@@ -35,6 +35,7 @@ Public Class FormAuxiliarForm3
 
             ProcessModule.DeOptimizeCode()
         Catch ex As Exception
+            ProcessModule.DeOptimizeCode()
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show("Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -109,6 +110,7 @@ Public Class FormAuxiliarForm3
             ProcessModule.DeOptimizeCode()
 
         Catch ex As Exception
+            ProcessModule.DeOptimizeCode()
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show("Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

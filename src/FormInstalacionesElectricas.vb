@@ -63,6 +63,7 @@ Public Class FormInstalacionesElectricas
             ElectricalInstallationModule.CargarCables()
             ElectricalInstallationModule.textChangedFromUser = True
         Catch ex As Exception
+            ElectricalInstallationModule.textChangedFromUser = True
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show("Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -330,6 +331,7 @@ Public Class FormInstalacionesElectricas
             ElectricalInstallationModule.CargarCables()
             ElectricalInstallationModule.textChangedFromUser = True
         Catch ex As Exception
+            ElectricalInstallationModule.textChangedFromUser = True
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show("Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
