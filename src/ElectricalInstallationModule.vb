@@ -74,7 +74,8 @@ Module ElectricalInstallationModule
         totalDat = ActSht.Cells(ActSht.Rows.Count, "B")
         totalHoja = totalDat.End(Excel.XlDirection.xlUp).Row
         For i = 2 To totalHoja
-            If ActSht.Cells(i, 2).Value = buscaCod Then
+            ' By its text: a numeric code's Value compared with text such as "D-100" raises.
+            If ActSht.Cells(i, 2).Text = buscaCod Then
                 formIER.lblDescripcion.Text = buscaCod & vbNewLine & ActSht.Cells(i, 3).Value
                 ' Setting i to the limit ends the loop after the first match.
                 i = totalHoja
@@ -199,6 +200,7 @@ Module ElectricalInstallationModule
         ' numeric check.
         If formIER.txtAlturaTuberia.Text <> "" And IsNumeric(formIER.txtAlturaTuberia.Text) = True Then
             Dim intOcultas As Integer = 0
+            Dim hallada As Boolean = False
             Dim s As Excel.Worksheet
             For Each h In Libro.Worksheets
                 With Libro.Sheets(h.Name)
@@ -217,12 +219,13 @@ Module ElectricalInstallationModule
                         intOcultas = intOcultas - 1
                         If h.Name = formIER.txtHojaExcelLimpia.Text Then
                             ' Runs when the walk reaches the sheet named in the clean-sheet field.
+                            hallada = True
                             AlturaIER(formIER.txtCedulaEtiqueta.Text, formIER.txtCedulaConsecutivo.Text, formIER.txtAlturaTuberia.Text, ieArregloDat)
                             formIER.txtCedulaConsecutivo.Text = formIER.txtCedulaConsecutivo.Text + 1
                         Else
                             ' The warning appears only on the last visible sheet, and only when
-                            ' the clean-sheet field is empty.
-                            If intOcultas = 0 And formIER.txtHojaExcelLimpia.Text = "" Then
+                            ' no visible sheet before it was named as the clean-sheet field.
+                            If intOcultas = 0 And Not hallada Then
                                 MsgBox("En el archivo de Excel no hay una hoja con el nombre " & vbNewLine & "indicado en el campo (Hoja de Excel limpia), cree" & vbNewLine & "una hoja limpia con el mismo nombre del campo.")
                             End If
                         End If
@@ -242,11 +245,16 @@ Module ElectricalInstallationModule
     Public Sub AlturaIER(perfil As String, conteo As Integer, altura As Double, datos() As Double)
         OptimizeCode()
         conectarAutoCAD()
+        If acadApp Is Nothing Or acadDoc Is Nothing Then
+            ' Nothing placed: back one, as at errores, since the caller advances it.
+            formIER.txtCedulaConsecutivo.Text = formIER.txtCedulaConsecutivo.Text - 1
+            DeOptimizeCode()
+            Exit Sub
+        End If
         Dim NewLayer As Object
         Dim acadLayo As Object
         acadLayo = acadDoc.ActiveLayout
         conectarAutoCAD()
-        If acadApp Is Nothing Or acadDoc Is Nothing Then Exit Sub
         EstablecerColorAcad(ierColorR, ierColorG, ierColorB)
         acadLayo = acadDoc.ActiveLayout
         Dim wbLibro As Object
@@ -631,9 +639,8 @@ errores:
     End Sub
 
     ''' <summary>
-    ''' Same split as EditarCa with an empty replacement, then the doubled comma left behind is
-    ''' collapsed. Example: ",A,B,C," with posicion 2 gives ",A,,C," and then ",A,C,". Replace
-    ''' collapses every ",," in the string, not only the one at posicion.
+    ''' Same split as EditarCa, with the replacement but not the comma after it. Example: ",A,B,C,"
+    ''' with posicion 2 and "" gives ",A," &amp; "C," = ",A,C,"; empty items elsewhere are kept.
     ''' </summary>
     Public Function EliminarCa(cadena As String, nuevaCadena As String, posicion As Integer) As String
         OptimizeCode()
@@ -658,7 +665,7 @@ errores:
         s1 = Right(cadena, Len(cadena) - p2)
         s2 = Right(cadena, Len(cadena) - p2)
 
-        EliminarCa = Replace(s & nuevaCadena & "," & s1, ",,", ",")
+        EliminarCa = s & nuevaCadena & s1
         DeOptimizeCode()
     End Function
 
@@ -752,6 +759,11 @@ errores:
         Dim arr(2, 0) As Double
 
         conectarAutoCAD()
+        If acadApp Is Nothing Or acadDoc Is Nothing Then
+            ' Nothing placed: back one, as after the objects, since the caller advances it.
+            formIER.txtCedulaConsecutivo.Text = formIER.txtCedulaConsecutivo.Text - 1
+            Exit Sub
+        End If
         EstablecerColorAcad(ierColorR, ierColorG, ierColorB)
 
         acadLayo = acadDoc.ActiveLayout
@@ -878,9 +890,9 @@ enMassage:
                         BuscandoDatos(acadDoc.Name, ctN, perfil & "-" & conteo, datos)
                     Case "AcDbHatch"
                         MsgBox("No se puede obtener el perimetro de este elemento.")
-                        ' Exit For also stops measuring and labelling the objects picked after a
-                        ' hatch.
-                        Exit For
+                        ' The hatch is neither labelled nor counted; the objects picked after it
+                        ' still are.
+                        Continue For
                     Case Else
                         ctN = ent2(itFind).Length
                         BuscandoDatos(acadDoc.Name, ctN, perfil & "-" & conteo, datos)

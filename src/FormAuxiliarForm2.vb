@@ -34,6 +34,7 @@ Public Class FormAuxiliarForm2
             ComboBox1.DropDownStyle = ComboBoxStyle.DropDown
             DeOptimizeCode()
         Catch ex As Exception
+            DeOptimizeCode()
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show($"Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -58,10 +59,10 @@ Public Class FormAuxiliarForm2
                 With .ActiveSheet
                     X_sheet = .Name
                 End With
-                ' Case-insensitive substring match, and the last matching item wins; for example,
-                ' typing "pvc" with two PVC entries selects the later one.
+                ' The list item equal to the text, in any case, gives the key searched; text that
+                ' is no item is searched as typed.
                 For Each item In ComboBox1.Items
-                    If item.ToLower().Contains(ComboBox1.Text.ToLower()) Then
+                    If item.ToLower() = ComboBox1.Text.ToLower() Then
                         X_Item = item.ToString
                     End If
                 Next
@@ -104,6 +105,7 @@ Public Class FormAuxiliarForm2
             ComboBox1.Select()
             DeOptimizeCode()
         Catch ex As Exception
+            DeOptimizeCode()
             Logger.LogError(ex, "Cuantificador - Error desconocido (!)")
             MessageBox.Show($"Se ha producido un error desconocido, puede encontrar más información en los logs del sistema.", "Error desconocido (!)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

@@ -257,6 +257,21 @@ Public Class ElectricalTests
     End Sub
 
     <Fact>
+    Public Sub Descripcion_ConUnCodigoNumericoEnCatGeneral_BuscaYAvisaSinError()
+        Using w As New World(Sub(wb)
+                                 Libro({T})(wb)
+                                 wb.Worksheet("CatGeneral").Cell("B6").Value = 1001
+                                 wb.Worksheet("CatGeneral").Cell("C6").Value = "Registro"
+                             End Sub)
+            Dim f = Abrir(w)
+            f.txtCableCodigo.Text = "1001"
+            Assert.Equal("1001" & vbNewLine & "Registro", f.lblDescripcion.Text)
+            Haz(Sub() f.txtCableCodigo.Text = "Z-9")
+            Assert.Equal("No se encontro el codigo en la base de datos (CatGeneral).", f.lblDescripcion.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CuantificarPlanta_RotulaLaPolilinea_EscribeFilas_CopiaLaHojaLimpia_YAvanza()
         Using w As New World(Libro({T}), drawing:="", picks:="point 0,0" & vbLf & "point 10,0" & vbLf & "point 10,10")
             Dim f = Abrir(w)
@@ -340,6 +355,78 @@ Public Class ElectricalTests
             Haz(Sub() f.btnCedulaEditar.PerformClick())
             Haz(Sub() f.btnGuardar.PerformClick())
             Assert.Equal({"10", "20", "30"}, GenPre(w, "A9", "A10", "A11"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CuantificarPlanta_PorObjetos_UnaTramaNoDejaOcultosLosSiguientes()
+        Using w As New World(Libro({T}), drawing:="hatch;0;0,0;10,0;10,10" & vbLf & "polyline;0;0,0;30,40", picks:="entity 1 5,5" & vbLf & "entity 2 15,20")
+            Dim f = Abrir(w)
+            f.CmbCuantificar.Text = "Objetos"
+            Assert.EndsWith("No se puede obtener el perimetro de este elemento.", Dialogs.Run(Sub() f.btnCuantificarPlanta.PerformClick()).Single())
+            Assert.Contains("2;polyline;GD-T;255,0,0;visible;0,0;30,40", Plano(w))
+            Assert.Contains(";mtext;GD-T;255,0,0;visible;15,20;30;T-5", Plano(w))
+            Assert.Equal("6", f.txtCedulaConsecutivo.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectorDeDuctos_ElegirUnaClaveContenidaEnOtraPosteriorPoneSuCodigo()
+        Using w As New World(Sub(wb)
+                                 Libro({T})(wb)
+                                 wb.Worksheet("listas").Cell("AD3").Value = "TUBO 10"
+                                 wb.Worksheet("listas").Cell("AE3").Value = "D-110"
+                             End Sub)
+            Dim f = Abrir(w)
+            Haz(Sub() Handler(f, "CeCodigo_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+            Dim f2 = Application.OpenForms.OfType(Of FormAuxiliarForm2)().Single()
+            f2.ComboBox1.SelectedIndex = 0
+            Haz(Sub() Handler(f2, "ComboBox1_KeyDown", New KeyEventArgs(Keys.Enter)))
+            Assert.Equal("D-100", f.txtCedulaCodigo.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Cuantificar_SinHojaLimpiaAvisa_YSinAutoCADSoloLoDice()
+        Using w As New World(Libro({T}))
+            Dim f = Abrir(w)
+            f.txtAlturaTuberia.Text = "2.5"
+            f.txtHojaExcelLimpia.Text = "Limpia"
+            Dim aviso = "En el archivo de Excel no hay una hoja con el nombre " & vbNewLine & "indicado en el campo (Hoja de Excel limpia), cree" & vbNewLine & "una hoja limpia con el mismo nombre del campo."
+            Assert.EndsWith(aviso, Dialogs.Run(Sub() f.btnCuantificarPlanta.PerformClick()).Single())
+            Assert.EndsWith(aviso, Dialogs.Run(Sub() f.btnCuantificarAltura.PerformClick()).Single())
+            ' AutoCAD not started in this Excel session: only its message, and nothing counted.
+            ProcessModule.acadApp = Nothing
+            ProcessModule.acadDoc = Nothing
+            f.txtHojaExcelLimpia.Text = "X"
+            For Each boton In {f.btnCuantificarAltura, f.btnCuantificarPlanta}
+                Assert.StartsWith("Grupo CYBETRA: Ha ocurrido un error al inicializar la aplicación de AutoCAD", Dialogs.Run(Sub() boton.PerformClick()).Single())
+                Assert.Equal({"5", "True"}, {f.txtCedulaConsecutivo.Text, w.App.ScreenUpdating.ToString()})
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnErrorAlCuantificarOAlBuscarElConcepto_DevuelveExcelASuEstado()
+        Dim restaurado = Sub(w As World) Assert.Equal({True, True}, {w.App.ScreenUpdating, w.App.EnableEvents})
+        Using w As New World(Libro({T}))
+            Dim f = Abrir(w)
+            f.txtCedulaConsecutivo.Text = "x"
+            For Each boton In {f.btnCuantificarPlanta, f.btnCuantificarAltura}
+                f.txtAlturaTuberia.Text = "2.5"
+                Assert.StartsWith("Error desconocido (!)", Dialogs.Run(Sub() boton.PerformClick()).Single())
+                restaurado(w)
+            Next
+        End Using
+        Using w As New World(Sub(wb)
+                                 Libro({T})(wb)
+                                 wb.Worksheets.Delete("CatGeneral")
+                             End Sub)
+            ElectricalInstallationModule.arregloCe = Nothing
+            Dialogs.Run(Sub() World.Click("BtnInstalaciones"))
+            Dim f = CuantificadorGDRibbon.myFormInstalacionElectrica
+            Assert.StartsWith("Error desconocido (!)", Dialogs.Run(Sub() Handler(f, "CeCodigo_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))).Single())
+            restaurado(w)
         End Using
     End Sub
 End Class
