@@ -302,8 +302,9 @@ Siguiente_columna:
         activeWkb = excelApp.ActiveWorkbook.Name
 
         If txt <> "" Then
-            ' From here to the end an error is skipped and the next line runs, so a missing sheet
-            ' or workbook leaves the lists partly filled and is not logged.
+            ' From here to the end an error is skipped and the next line runs, so a loop whose
+            ' condition fails would run its body for ever: the loops run only once the reference
+            ' workbook is open (else the lists stay empty, not logged) and the sizes once Hoja is set.
             On Error Resume Next
             If wbPerfilesAcero Is Nothing Then
                 OptimizeCode()
@@ -316,6 +317,7 @@ Siguiente_columna:
                 excelApp.Workbooks(activeWkb).Activate()
                 Call Me.Activate()
             End If
+            If wbPerfilesAcero Is Nothing Then Exit Sub
             While wbPerfilesAcero.Worksheets("LISTA").Cells(indexRow, indexCol).Value <> ""
                 Do While wbPerfilesAcero.Worksheets("LISTA").Cells(indexRow, indexCol).Value <> ""
 siguiente_columna:
@@ -349,16 +351,19 @@ siguiente_columna:
             If Len(CmbPerfilImca.Text) = InStr(CmbPerfilImca.Text, "-") Then
                 delta = 0
                 indexRow = 4
+                ' Listing needs Hoja, which is set only by a denomination pick.
+                If Hoja <> "" Then
 siguienteRow:
-                While wbPerfilesAcero.Worksheets(Hoja).Cells(indexRow, 1).Value <> ""
-                    ListBoxSistemaMetrico.Items.Add(wbPerfilesAcero.Worksheets(Hoja).Cells(indexRow, 1).Value)
-                    indexRow = indexRow + 1
-                End While
-                indexRow = 4
-                While wbPerfilesAcero.Worksheets(Hoja).Cells(indexRow, 2).Value <> ""
-                    ListBoxSistemaIngles.Items.Add(wbPerfilesAcero.Worksheets(Hoja).Cells(indexRow, 2).Value)
-                    indexRow = indexRow + 1
-                End While
+                    While wbPerfilesAcero.Worksheets(Hoja).Cells(indexRow, 1).Value <> ""
+                        ListBoxSistemaMetrico.Items.Add(wbPerfilesAcero.Worksheets(Hoja).Cells(indexRow, 1).Value)
+                        indexRow = indexRow + 1
+                    End While
+                    indexRow = 4
+                    While wbPerfilesAcero.Worksheets(Hoja).Cells(indexRow, 2).Value <> ""
+                        ListBoxSistemaIngles.Items.Add(wbPerfilesAcero.Worksheets(Hoja).Cells(indexRow, 2).Value)
+                        indexRow = indexRow + 1
+                    End While
+                End If
             Else
                 ' delta counts the characters typed after the first dash, and perfil holds them.
                 ' For "AB-12", InStr is 3 and Len is 5, so delta is 2 and perfil is "12".

@@ -52,6 +52,16 @@ Public Class MetalicStructureTests
         Return ws.Cell(r, 3).GetString() & "|" & ws.Cell(r, 4).GetString() & "|" & If(ws.Cell(r, 5).IsEmpty(), "", Math.Round(ws.Cell(r, 5).GetDouble(), 4).ToString())
     End Function
 
+    ''' <summary>
+    ''' Runs action on another thread and fails if it has not ended in 20 s, so that a hang fails this
+    ''' test alone (Mono does not abort a thread spinning in On Error Resume Next).
+    ''' </summary>
+    Private Shared Sub SinColgarse(action As Action)
+        Dim hilo As New Threading.Thread(Sub() action()) With {.IsBackground = True}
+        hilo.Start()
+        Assert.True(hilo.Join(20000), "Still running after 20 s: hung.")
+    End Sub
+
     <Fact>
     Public Sub TypingAFamilyNameListsItsDenominations()
         Using world As New World(AddressOf Libro)
@@ -59,6 +69,26 @@ Public Class MetalicStructureTests
             Assert.Empty(Dialogs.Run(Sub() f.CmbPerfilImca.Text = "p"))
             Assert.Equal({"IPR", "PTR"}, f.ListBoxDenominacion.Items.Cast(Of String)())
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub TypingADashBeforeAnyDenominationOrWithoutTheReferenceBookListsNothing()
+        Using world As New World(AddressOf Libro)
+            Dim f = Abrir()
+            SinColgarse(Sub() f.CmbPerfilImca.Text = "IPR-")
+            Assert.Equal(0, f.ListBoxSistemaMetrico.Items.Count + f.ListBoxSistemaIngles.Items.Count)
+        End Using
+        Dim ruta = FormEstructuraMetalica.perfilesAceroPath
+        Try
+            FormEstructuraMetalica.perfilesAceroPath = Path.Combine(Path.GetTempPath(), "no-hay", "Perfiles acero.xlsx")
+            Using world As New World(AddressOf Libro)
+                Dim f = Abrir()
+                SinColgarse(Sub() f.CmbPerfilImca.Text = "IPR")
+                Assert.Empty(f.ListBoxDenominacion.Items)
+            End Using
+        Finally
+            FormEstructuraMetalica.perfilesAceroPath = ruta
+        End Try
     End Sub
 
     <Fact>
