@@ -198,13 +198,14 @@ Finalizar:
                 Next
                 Dim totImaBloq As Integer
                 totImaBloq = bloqueC * bloqueF
-                ' With no shapes the grid stays 0, and only the A:L quantity area is printed.
-                If totImaBloq = 0 Then
+                ' With no shapes the grid stays 0, and with no counted picture there is no image
+                ' page: either way only the A:L quantity area is printed.
+                If totImaBloq = 0 Or imaCont = 0 Then
                     hoja.PageSetup.PrintArea = hoja.Range("A1:" & fila_rango).Address
                 Else
                     Dim pagImaDer As Integer
                     ' Image pages are rounded up. Example: 13 images at 6 per page need 3 pages,
-                    ' which ends the image area at X193.
+                    ' which ends the image area at X193. The sheet has ten pages, so more end at X627.
                     pagImaDer = colfilAct.WorksheetFunction.RoundUp((imaCont / totImaBloq), 0)
                     Dim celda_rangoimg As String
                     Select Case pagImaDer
@@ -226,7 +227,7 @@ Finalizar:
                             celda_rangoimg = "X503"
                         Case 9
                             celda_rangoimg = "X565"
-                        Case 10
+                        Case Is >= 10
                             celda_rangoimg = "X627"
                     End Select
                     hoja.PageSetup.PrintArea = hoja.Range("A1:" & fila_rango & ",M1:" & celda_rangoimg).Address

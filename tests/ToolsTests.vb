@@ -214,6 +214,34 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub CreaPDFhojas2PrintsNoImagePageWithoutCountedPicturesAndAtMostTen()
+        Using world As New World(Sub(wb)
+            Dim res = wb.AddWorksheet("Resumen")
+            res.Cell("C2").Value = "pdf-uno" : res.Cell("C3").Value = "pdf-dos" : res.Cell("C4").Value = "pdf-tres"
+            For Each n In {"H1", "H2", "H3"}
+                Dim ws = wb.AddWorksheet(n)
+                For Each c In {"A1", "L69", "A70", "X69", "X627", "X628"}
+                    ws.Cell(c).Value = n & "-" & c
+                Next
+                ws.Cell("J66").Value = 1
+            Next
+            Pic(wb.Worksheet("H1"), "CAP-GD-0", 320, 460, "A200")
+            ' H2 holds a logo only; H3 eleven pictures of a page each (450 x 675 pt).
+            Pic(wb.Worksheet("H2"), "lgLogo", 40, 40, "B2")
+            For i = 1 To 11
+                Pic(wb.Worksheet("H3"), "Imagen " & i, 600, 900, "A200")
+            Next
+        End Sub)
+            Assert.Empty(Dialogs.Run(Sub() World.Click("BtnPdf")))
+            Dim pdf = Function(f As String) File.ReadAllText(Path.Combine(world.Folder, f), Text.Encoding.GetEncoding(28591))
+            Dim uno = pdf("pdf-uno.pdf"), dos = pdf("pdf-dos.pdf"), tres = pdf("pdf-tres.pdf")
+            Assert.Contains("(H1-X69)", uno)
+            Assert.Contains("(H2-L69)", dos) : Assert.DoesNotContain("H2-X69", dos) : Assert.DoesNotContain("H2-A70", dos)
+            Assert.Contains("(H3-X627)", tres) : Assert.DoesNotContain("H3-X628", tres) : Assert.DoesNotContain("H3-A70", tres)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AbrirGeneradorSavesTheTemplateAsANewXlsmOrCancels()
         Using world As New World(Sub(wb) wb.AddWorksheet("H"))
             Dim plantilla = Path.Combine(world.Folder, "plantilla.xlsx")
