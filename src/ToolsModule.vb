@@ -143,13 +143,12 @@ Finalizar:
         Dim colfilAct As Object
         LibroAct = libro.ActiveSheet
         colfilAct = libro.Application
-        ' PDF names are read from column C starting at row 2, one row per exported sheet, in sheet
-        ' order. Each export re-activates Resumen, so from the second sheet on the names come from
-        ' Resumen's column C.
+        ' PDF names are read from Resumen's column C starting at row 2, one row per exported sheet,
+        ' in sheet order, whichever sheet is active.
         num_pag = 2
         For Each hoja In libro.Sheets
             If hoja.Name <> "Resumen" And hoja.Name <> "Generales" And hoja.Name <> "CatGeneralS" And hoja.Name <> "CatGeneralT" And hoja.Name <> "CatGeneralCB" And hoja.Name <> "listas" And hoja.Name <> "CatGeneralND" And hoja.Name <> "CatGeneral" And hoja.Name <> "Partida" And hoja.Name <> "CUADRO DE CARGAS" And hoja.Name <> "GenPre" And hoja.Name <> "CatGeneralUN" Then
-                destino = libro.Path & "\" & colfilAct.Range("C" & num_pag).Value & ".pdf"
+                destino = libro.Path & "\" & libro.Sheets("Resumen").Range("C" & num_pag).Value & ".pdf"
                 ' Quantity pages are 62 rows apart (J66, J128, J190, …), and the print area ends
                 ' three rows below the checked cell. Example: if J128 is non-zero and J190 is
                 ' zero, the area is A1:L131.
@@ -173,6 +172,9 @@ Finalizar:
                     fila_rango = "L565"
                 ElseIf hoja.Range("J624").Value <> 0 Then
                     fila_rango = "L627"
+                Else
+                    ' No quantity on the sheet: its first page only.
+                    fila_rango = "L69"
                 End If
                 Dim tamoric_h As Double
                 ' The image region is rows 19–64, columns 14–23 (N19:W64). Its size decides how
