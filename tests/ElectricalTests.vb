@@ -395,9 +395,7 @@ Public Class ElectricalTests
             Dim aviso = "En el archivo de Excel no hay una hoja con el nombre " & vbNewLine & "indicado en el campo (Hoja de Excel limpia), cree" & vbNewLine & "una hoja limpia con el mismo nombre del campo."
             Assert.EndsWith(aviso, Dialogs.Run(Sub() f.btnCuantificarPlanta.PerformClick()).Single())
             Assert.EndsWith(aviso, Dialogs.Run(Sub() f.btnCuantificarAltura.PerformClick()).Single())
-            ' AutoCAD not started in this Excel session: only its message, and nothing counted.
-            ProcessModule.acadApp = Nothing
-            ProcessModule.acadDoc = Nothing
+            ' AutoCAD not running: only its message, and nothing counted.
             f.txtHojaExcelLimpia.Text = "X"
             For Each boton In {f.btnCuantificarAltura, f.btnCuantificarPlanta}
                 Assert.StartsWith("Grupo CYBETRA: Ha ocurrido un error al inicializar la aplicación de AutoCAD", Dialogs.Run(Sub() boton.PerformClick()).Single())
