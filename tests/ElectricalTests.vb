@@ -399,21 +399,21 @@ Public Class ElectricalTests
             f.txtHojaExcelLimpia.Text = "X"
             For Each boton In {f.btnCuantificarAltura, f.btnCuantificarPlanta}
                 Assert.StartsWith("Grupo CYBETRA: Ha ocurrido un error al inicializar la aplicación de AutoCAD", Dialogs.Run(Sub() boton.PerformClick()).Single())
-                Assert.Equal({"5", "True"}, {f.txtCedulaConsecutivo.Text, w.App.ScreenUpdating.ToString()})
+                Assert.Equal("5", f.txtCedulaConsecutivo.Text)
+                w.ExcelRestaurado()
             Next
         End Using
     End Sub
 
     <Fact>
     Public Sub UnErrorAlCuantificarOAlBuscarElConcepto_DevuelveExcelASuEstado()
-        Dim restaurado = Sub(w As World) Assert.Equal({True, True}, {w.App.ScreenUpdating, w.App.EnableEvents})
         Using w As New World(Libro({T}))
             Dim f = Abrir(w)
             f.txtCedulaConsecutivo.Text = "x"
             For Each boton In {f.btnCuantificarPlanta, f.btnCuantificarAltura}
                 f.txtAlturaTuberia.Text = "2.5"
                 Assert.StartsWith("Error desconocido (!)", Dialogs.Run(Sub() boton.PerformClick()).Single())
-                restaurado(w)
+                w.ExcelRestaurado()
             Next
         End Using
         Using w As New World(Sub(wb)
@@ -424,7 +424,7 @@ Public Class ElectricalTests
             Dialogs.Run(Sub() World.Click("BtnInstalaciones"))
             Dim f = CuantificadorGDRibbon.myFormInstalacionElectrica
             Assert.StartsWith("Error desconocido (!)", Dialogs.Run(Sub() Handler(f, "CeCodigo_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))).Single())
-            restaurado(w)
+            w.ExcelRestaurado()
         End Using
     End Sub
 End Class

@@ -67,12 +67,6 @@ Public Class FormLibreTests
             Select(Function(r) r & ":" & ws.Cell(r, 3).GetString() & "|" & ws.Cell(r, 4).GetString() & "|" & ws.Cell(r, 5).GetString()).ToArray()
     End Function
 
-    ''' <summary>Screen updating, events and automatic calculation are back on.</summary>
-    Private Shared Sub ExcelRestaurado(world As World)
-        Assert.Equal({True, True}, {world.App.ScreenUpdating, world.App.EnableEvents})
-        Assert.Equal(Excel.XlCalculation.xlCalculationAutomatic, world.App.Calculation)
-    End Sub
-
     <Fact>
     Public Sub OpeningSetsTheCombosAndListsThePrefixesOfTheRowBlocks()
         Dim seen As New List(Of String)
@@ -198,7 +192,7 @@ Public Class FormLibreTests
             ' The scale is read after the picks: the polyline is drawn, but it gets no label and no row.
             Assert.Equal({"Error: El valor de 'Escala DWG' no es un número válido."}, Cuantificar(f, "P", escala:="x"))
             Assert.True(f.Visible)
-            ExcelRestaurado(world)
+            world.ExcelRestaurado()
             Assert.Empty(Etiquetas(world))
             Assert.Equal("1", f.TxtConsecutivo.Text)
             Assert.Empty(Filas(world))
@@ -217,7 +211,7 @@ Public Class FormLibreTests
                 Dim seen = Cuantificar(f, "P", elementos:=elementos)
                 Assert.Single(seen)
                 Assert.Contains("verifique que la aplicación esté abierta", seen(0))
-                ExcelRestaurado(world)
+                world.ExcelRestaurado()
             Next
             Assert.Equal({"21:plano.txt|P-1|7"}, Filas(world))
         End Using
@@ -230,7 +224,7 @@ Public Class FormLibreTests
             Assert.Equal({"A-B", "A"}, f.CmbEtiqueta.Items.Cast(Of String)())
             Assert.Empty(Dialogs.Run(Sub() f.CmbEtiqueta.Text = "A-B"))
             Assert.Equal("3", f.TxtConsecutivo.Text)
-            ExcelRestaurado(world)
+            world.ExcelRestaurado()
             ElegirColor(f, "255,0,0")
             Assert.Empty(Cuantificar(f, "A-B"))
             Assert.Empty(Cuantificar(f, "A-B", elementos:="Varios"))

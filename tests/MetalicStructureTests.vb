@@ -100,8 +100,7 @@ Public Class MetalicStructureTests
             Assert.Equal({"51x51x4.8", "76x76x6.4", "102x102x6.4", "152x152x6.4"}, f.ListBoxSistemaMetrico.Items.Cast(Of String)())
             Assert.Equal({"2x2x.188", "3x3x.250", "4x4x.250", "6x6x.250"}, f.ListBoxSistemaIngles.Items.Cast(Of String)())
             ' The reference book's lookup leaves Excel restored.
-            Assert.Equal({True, True}, {world.App.ScreenUpdating, world.App.EnableEvents})
-            Assert.Equal(Excel.XlCalculation.xlCalculationAutomatic, world.App.Calculation)
+            world.ExcelRestaurado()
         End Using
     End Sub
 

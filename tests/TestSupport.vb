@@ -112,6 +112,12 @@ Public NotInheritable Class World
         End Using
     End Sub
 
+    ''' <summary>Screen updating, events and automatic calculation are back on.</summary>
+    Public Sub ExcelRestaurado()
+        Assert.Equal({True, True}, {App.ScreenUpdating, App.EnableEvents})
+        Assert.Equal(Excel.XlCalculation.xlCalculationAutomatic, App.Calculation)
+    End Sub
+
     ''' <summary>Saves the workbook and opens the saved file with ClosedXML, to read what was written.</summary>
     Public Function Saved() As ClosedXML.Excel.XLWorkbook
         Book.Save()
