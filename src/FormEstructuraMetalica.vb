@@ -48,12 +48,9 @@ Public Class FormEstructuraMetalica
         Try
             ' CInt throws on a non-numeric label, which ends in the error handler.
             Dim numer As Integer = CInt(LblPerfilCount.Text)
-            Const numer1 As Integer = 1
-            Dim contador As Double
 
             If numer > 0 Then
-                contador = MetalicStructureModule.CompruebaEMC(numer) + numer1
-                LblPerfilCurrent.Text = CStr(contador)
+                LblPerfilCurrent.Text = CStr(MetalicStructureModule.CompruebaEMC(numer) + 1)
                 MetalicStructureModule.CargarEMC(MetalicStructureModule.CompruebaEMC(numer))
                 ChkPeso.Checked = True
             End If

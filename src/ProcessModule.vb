@@ -169,7 +169,7 @@ Public Module ProcessModule
         Dim myUtility As Object
 
 
-        myUtility = CType(acadDoc.Application.Preferences, Object).User
+        myUtility = acadDoc.Application.Preferences.User
         pasos = 1
 
         ' If either of the first two picks fails, no polyline exists yet. The jump skips measuring
