@@ -37,9 +37,8 @@ Module AjustarCapturaModule
 
         'renombrar capturas
         For Each objetoDXF In hoja.Shapes
-            ' Type 13 is the Office picture shape type. Names starting with "lg" are never
-            ' touched.
-            If objetoDXF.Type = 13 And Left(objetoDXF.Name, 2) <> "lg" Then
+            ' Names starting with "lg" are never touched.
+            If objetoDXF.Type = Office.MsoShapeType.msoPicture And Left(objetoDXF.Name, 2) <> "lg" Then
                 ' Renaming comes first so that re_acomodarCaptura ignores pictures still named
                 ' CAPTURA, and only pictures placed in this pass (CAP-GD-n) block a spot.
                 objetoDXF.Name = "CAPTURA"
@@ -48,7 +47,7 @@ Module AjustarCapturaModule
 
         'acomodar capturas
         For Each objetoDXF In hoja.Shapes
-            If objetoDXF.Type = 13 And Left(objetoDXF.Name, 2) <> "lg" And Left(objetoDXF.Name, 2) <> "GD" Then
+            If objetoDXF.Type = Office.MsoShapeType.msoPicture And Left(objetoDXF.Name, 2) <> "lg" And Left(objetoDXF.Name, 2) <> "GD" Then
                 If objetoDXF.Width > exc.Range(exc.Cells(19, 14), exc.Cells(19, 23)).Width Then
                     avanceEnY = exc.Range(exc.Cells(19, 14), exc.Cells(19, 23)).Width / objetoDXF.Width
                     ' A picture wider than columns N:W of row 19 is scaled to that width times
@@ -141,7 +140,7 @@ Module AjustarCapturaModule
                 re_acomodarCaptura = True
 
                 For Each objetoDXF In hoja.Shapes
-                    If objetoDXF.Type = 13 And Left(objetoDXF.Name, 2) <> "lg" And objetoDXF.Name <> figura.Name And objetoDXF.Name <> "CAPTURA" Then
+                    If objetoDXF.Type = Office.MsoShapeType.msoPicture And Left(objetoDXF.Name, 2) <> "lg" And objetoDXF.Name <> figura.Name And objetoDXF.Name <> "CAPTURA" Then
                         limHX(0) = objetoDXF.Left
                         limHY(0) = objetoDXF.Left + objetoDXF.Width
                         limHX(1) = objetoDXF.Top
@@ -194,7 +193,7 @@ Module AjustarCapturaModule
                 For Each objetoDXF In hoja.Shapes
                     ' Unlike re_acomodarCaptura, this does not skip pictures named CAPTURA, so
                     ' they also count as obstacles.
-                    If objetoDXF.Type = 13 And Left(objetoDXF.Name, 2) <> "lg" And objetoDXF.Name <> figura.Name Then
+                    If objetoDXF.Type = Office.MsoShapeType.msoPicture And Left(objetoDXF.Name, 2) <> "lg" And objetoDXF.Name <> figura.Name Then
                         limHX(0) = objetoDXF.Left
                         limHY(0) = objetoDXF.Left + objetoDXF.Width
                         limHX(1) = objetoDXF.Top

@@ -88,7 +88,7 @@ Module ScreenshotModule
         Dim proporcionhoja As Double = libro.ActiveSheet.Cells(1, 1).Value / 100
             For Each imagen As Object In hoja.Shapes
                 'observo las figuras que se hayan insertado
-                If imagen.Type = 13 And Left(imagen.Name, 2) <> "lg" And imagen.Name <> "GD" Then
+                If imagen.Type = Office.MsoShapeType.msoPicture And Left(imagen.Name, 2) <> "lg" And imagen.Name <> "GD" Then
 
 
                     If imagen.Width > hoja.Range(hoja.Cells(19, 14), hoja.Cells(19, 23)).Width Then
@@ -173,7 +173,7 @@ Module ScreenshotModule
 
             For Each imageneswelll In hoja.Shapes
                 'observo las figuras que se hayan insertado
-                If imageneswelll.Type = 13 And Left(imageneswelll.Name, 2) <> "lg" And imageneswelll.Name <> figura.Name Then
+                If imageneswelll.Type = Office.MsoShapeType.msoPicture And Left(imageneswelll.Name, 2) <> "lg" And imageneswelll.Name <> figura.Name Then
                     esquinaINIELLS(0) = imageneswelll.Left
                     esquinaFINELLS(0) = imageneswelll.Left + imageneswelll.Width
                     esquinaINIELLS(1) = imageneswelll.Top
