@@ -10,14 +10,13 @@ Module AjustarCapturaModule
         Dim hoja As Object = exc.ActiveSheet
         Dim comodin As Object = exc.Cells
 
-        Dim avanceEnX As Double
         Dim avanceEnY As Double
 
 
         Dim contadorFigv As Integer = 0
         Dim numSegmentoV, numSegmentoH, numCroquis As Integer
         Dim posInicialY, posInicialX As Double
-        Dim ppX, ppY, pInicialX, pInicialY As Double
+        Dim ppY, pInicialX, pInicialY As Double
 
 
         numSegmentoV = 1

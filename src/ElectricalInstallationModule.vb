@@ -370,7 +370,6 @@ errores:
         Dim iCable As Integer
         Dim ocultas As Boolean
         Dim ws As Object
-        Dim queHoja As String
         Dim ActSht As Object
         Dim h As Excel.Worksheet
         Dim numCable(CInt(formIER.txtCable1.Text) - 1) As String
@@ -927,7 +926,6 @@ saliendo:
         Dim iX As Integer
         Dim wbLibro As Object
         Dim ws As Object
-        Dim aDoc As String
         wbLibro = excelApp.ActiveWorkbook
         ws = wbLibro.ActiveSheet
 

@@ -405,10 +405,8 @@ Public Class FormInstalacionesElectricas
             nomCedula = txtCedulaEtiqueta.Text
             ' Until cédulas are loaded there is nothing to match against.
             If ElectricalInstallationModule.arregloCe Is Nothing Then Return
-            Dim ti As String
             ' arregloCe is two-dimensional: row 0 holds the labels, with one column per cédula.
             For c = 0 To ElectricalInstallationModule.arregloCe.GetLength(1) - 1
-                ti = ElectricalInstallationModule.arregloCe(0, c)
                 If nomCedula = ElectricalInstallationModule.arregloCe(0, c) Then
                     ' Columns are 0-based but txtCedula2 is 1-based, so a match in column 0 shows
                     ' "1". Only the first matching column is used.

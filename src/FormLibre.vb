@@ -83,12 +83,10 @@ Public Class FormLibre
     End Sub
     Private Sub BtnCuantificar_Click(sender As Object, e As EventArgs) Handles BtnCuantificar.Click
         Dim ErrorString As String
-        Dim ua As String
 
         Try
             ErrorString = String.Empty
 
-            Dim controlOcurrenciaError As Boolean = False
             ' Assigning Text raises TextChanged when trimming changes it. For a prefix not yet
             ' saved, that resets the measure type to Longitud before SaveQuantifiersData reads it.
             CmbEtiqueta.Text = Trim(CmbEtiqueta.Text)

@@ -187,8 +187,6 @@ Finalizar:
                 Dim bloqueF As Integer = 0
                 Dim bloqueC As Integer = 0
                 For Each shp As Excel.Shape In hoja.Shapes
-                    Dim ContImaTot As Integer
-                    ContImaTot = hoja.Shapes.Count
                     If shp.Type = MsoShapeType.msoPicture And (Left(shp.Name, 7) = "CAP-GD-" Or shp.Name = "GD" Or shp.Name = "TELRANOR" Or Left(shp.Name, 6) = "Imagen") Then
                         imaCont = imaCont + 1
                     End If
