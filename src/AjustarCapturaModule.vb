@@ -10,20 +10,20 @@ Module AjustarCapturaModule
         Dim hoja As Object = exc.ActiveSheet
         Dim comodin As Object = exc.Cells
 
-        Dim avanceEnY As Double
+        Dim difproporcion As Double
 
 
         Dim contadorFigv As Integer = 0
         Dim numSegmentoV, numSegmentoH, numCroquis As Integer
-        Dim posInicialY, posInicialX As Double
-        Dim ppY, pInicialX, pInicialY As Double
+        Dim Altura_imagen, Ancho_imagen As Double
+        Dim proporcionhoja, pInicialX, pInicialY As Double
 
 
         numSegmentoV = 1
         numSegmentoH = 1
 
 
-        avanceEnY = 1
+        difproporcion = 1
 
         ' Cell A1 holds the scale as a percentage, so an empty A1 is seeded with 99 and the scale
         ' becomes 0.99.
@@ -31,7 +31,7 @@ Module AjustarCapturaModule
             libro.ActiveSheet.Cells(1, 1).Value = 99
         End If
 
-        ppY = libro.ActiveSheet.Cells(1, 1).Value / 100
+        proporcionhoja = libro.ActiveSheet.Cells(1, 1).Value / 100
 
 
         'renombrar capturas
@@ -48,34 +48,32 @@ Module AjustarCapturaModule
         For Each objetoDXF In hoja.Shapes
             If objetoDXF.Type = Office.MsoShapeType.msoPicture And Left(objetoDXF.Name, 2) <> "lg" And Left(objetoDXF.Name, 2) <> "GD" Then
                 If objetoDXF.Width > exc.Range(exc.Cells(19, 14), exc.Cells(19, 23)).Width Then
-                    avanceEnY = exc.Range(exc.Cells(19, 14), exc.Cells(19, 23)).Width / objetoDXF.Width
+                    difproporcion = exc.Range(exc.Cells(19, 14), exc.Cells(19, 23)).Width / objetoDXF.Width
                     ' A picture wider than columns N:W of row 19 is scaled to that width times
                     ' A1/100. For example, a 500 pt area and a 1000 pt picture give 1000*0.5*0.99
                     ' = 495.
-                    objetoDXF.Width = (Math.Round(objetoDXF.Width * avanceEnY * ppY, 2))
+                    objetoDXF.Width = (Math.Round(objetoDXF.Width * difproporcion * proporcionhoja, 2))
                 End If
 
                 If objetoDXF.Height > exc.Range(exc.Cells(19, 14), exc.Cells(64, 14)).Height Then
-                    avanceEnY = exc.Range(exc.Cells(19, 14), exc.Cells(64, 14)).Height / objetoDXF.Height
-                    objetoDXF.Height = (Math.Round(objetoDXF.Height * avanceEnY * ppY, 2))
+                    difproporcion = exc.Range(exc.Cells(19, 14), exc.Cells(64, 14)).Height / objetoDXF.Height
+                    objetoDXF.Height = (Math.Round(objetoDXF.Height * difproporcion * proporcionhoja, 2))
                 End If
 
                 ' Whatever the earlier steps did, the width always ends at the area width times
                 ' A1/100.
-                objetoDXF.Width = exc.Range(exc.Cells(19, 14), exc.Cells(19, 23)).Width * ppY
+                objetoDXF.Width = exc.Range(exc.Cells(19, 14), exc.Cells(19, 23)).Width * proporcionhoja
 
 
-                ' posInicialX holds the height and is the vertical step. posInicialY holds the
-                ' width and is the horizontal step, so candidate spots tile the frame by picture
-                ' size.
-                posInicialX = objetoDXF.Height
-                posInicialY = objetoDXF.Width
+                ' Candidate spots tile the frame by picture size.
+                Altura_imagen = objetoDXF.Height
+                Ancho_imagen = objetoDXF.Width
 
                 For numCroquis = 1 To 10
                     'CALCULO DE LOS LIMITES VERTICALES DONDE SE CARGARA LA CAPTURA
-                    For pInicialY = exc.Cells(19 + (numCroquis - 1) * 62, 14).Top To exc.Cells(65 + (numCroquis - 1) * 62, 14).Top Step posInicialX
+                    For pInicialY = exc.Cells(19 + (numCroquis - 1) * 62, 14).Top To exc.Cells(65 + (numCroquis - 1) * 62, 14).Top Step Altura_imagen
                         'CALCULO DE LOS LIMITES HORIZONTALES DONDE SE CARGARA LA CAPTURA
-                        For pInicialX = exc.Cells(19, 14).Left To (exc.Range(exc.Cells(19, 14), exc.Cells(19, 23)).Width + exc.Cells(19, 14).Left) Step posInicialY
+                        For pInicialX = exc.Cells(19, 14).Left To (exc.Range(exc.Cells(19, 14), exc.Cells(19, 23)).Width + exc.Cells(19, 14).Left) Step Ancho_imagen
                             If (re_acomodarCaptura(objetoDXF, pInicialX, pInicialY, numCroquis)) Then
                                 'PONIENDOLE NUEVA POSICION
                                 objetoDXF.Left = (pInicialX)

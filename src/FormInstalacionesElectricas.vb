@@ -104,7 +104,7 @@ Public Class FormInstalacionesElectricas
         End Try
     End Sub
 
-    Private Sub CL1_Click(sender As Object, e As EventArgs) Handles btnCedulaColor.Click
+    Private Sub btnCedulaColor_Click(sender As Object, e As EventArgs) Handles btnCedulaColor.Click
         Try
             Dim colorDialog As New ColorDialog()
             If colorDialog.ShowDialog() = DialogResult.OK Then
@@ -119,7 +119,7 @@ Public Class FormInstalacionesElectricas
         End Try
     End Sub
 
-    Private Sub CommandButton1_Click(sender As Object, e As EventArgs) Handles btnCedulaCrear.Click
+    Private Sub btnCedulaCrear_Click(sender As Object, e As EventArgs) Handles btnCedulaCrear.Click
         Try
 
             ' En caso de que auxiliarForm2 esté abierto, cerrarlo
@@ -146,7 +146,7 @@ Public Class FormInstalacionesElectricas
         End Try
     End Sub
 
-    Private Sub CommandButton10_Click(sender As Object, e As EventArgs) Handles btnGuardar.Click
+    Private Sub btnGuardar_Click(sender As Object, e As EventArgs) Handles btnGuardar.Click
         Try
             ' txtCedula1 greater than zero is the test used throughout for "a cédula exists".
             ' Non-numeric text throws and lands in the handler below.
@@ -162,7 +162,7 @@ Public Class FormInstalacionesElectricas
         End Try
     End Sub
 
-    Private Sub CommandButton11_Click(sender As Object, e As EventArgs) Handles btnCapturaCroquis.Click
+    Private Sub btnCapturaCroquis_Click(sender As Object, e As EventArgs) Handles btnCapturaCroquis.Click
         Try
             ProcessModule.Capturar_Croquis()
         Catch ex As Exception
@@ -171,7 +171,7 @@ Public Class FormInstalacionesElectricas
         End Try
     End Sub
 
-    Private Sub CommandButton12_Click(sender As Object, e As EventArgs) Handles btnCuantificarAltura.Click
+    Private Sub btnCuantificarAltura_Click(sender As Object, e As EventArgs) Handles btnCuantificarAltura.Click
         Try
             txtCedulaEtiqueta.Text = Trim(txtCedulaEtiqueta.Text)
             ElectricalInstallationModule.CuantificarAltura()
@@ -182,7 +182,7 @@ Public Class FormInstalacionesElectricas
         End Try
     End Sub
 
-    Private Sub CommandButton2_Click(sender As Object, e As EventArgs) Handles btnCedulaEliminar.Click
+    Private Sub btnCedulaEliminar_Click(sender As Object, e As EventArgs) Handles btnCedulaEliminar.Click
         Try
             If CDbl(txtCedula1.Text) > 0 Then
                 ElectricalInstallationModule.EliminarCedula(CInt(txtCedula1.Text))
@@ -231,7 +231,7 @@ Public Class FormInstalacionesElectricas
         End Try
     End Sub
 
-    Private Sub CommandButton5_Click(sender As Object, e As EventArgs) Handles btnCedulaEditar.Click
+    Private Sub btnCedulaEditar_Click(sender As Object, e As EventArgs) Handles btnCedulaEditar.Click
         Try
             ElectricalInstallationModule.EditarCedula()
         Catch ex As Exception
@@ -249,7 +249,7 @@ Public Class FormInstalacionesElectricas
         End Try
     End Sub
 
-    Private Sub CommandButton7_Click(sender As Object, e As EventArgs) Handles btnCuantificarPlanta.Click
+    Private Sub btnCuantificarPlanta_Click(sender As Object, e As EventArgs) Handles btnCuantificarPlanta.Click
         Try
             Dim i As Integer
             Dim hallada As Boolean = False
@@ -318,12 +318,12 @@ Public Class FormInstalacionesElectricas
         End Try
     End Sub
 
-    Private Sub CommandButton8_Click(sender As Object, e As EventArgs) Handles btnOcultar.Click
+    Private Sub btnOcultar_Click(sender As Object, e As EventArgs) Handles btnOcultar.Click
         ' Hiding keeps the form and its fields. The Closed handler and its save do not run.
         Me.Hide()
     End Sub
 
-    Private Sub CommandButton9_Click(sender As Object, e As EventArgs) Handles btnCargar.Click
+    Private Sub btnCargar_Click(sender As Object, e As EventArgs) Handles btnCargar.Click
         Try
             ' Same guard as in Load: fields filled by CargarCables must not trigger a cédula
             ' lookup.
