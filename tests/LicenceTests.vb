@@ -1,7 +1,7 @@
 Imports System.Data
 Imports MySql.Data.MySqlClient
 
-' Licences (issue 7): cfg.txt, act-cde.txt, the licence check's refusals and the licence administration,
+' Licences: cfg.txt, act-cde.txt, the licence check's refusals and the licence administration,
 ' against the MariaDB that the SELVIMEX_DB_* settings name (.ci/run starts it and loads src/licenses.sql).
 ' No test makes a licence that ValidateLicense accepts.
 Public Class LicenceTests

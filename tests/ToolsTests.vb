@@ -1,6 +1,6 @@
 Imports ClosedXML.Excel
 
-''' <summary>Issue 4: the sheet and generator tools, capture placement and the cinema-type dialog, run from the ribbon.</summary>
+''' <summary>The sheet and generator tools, capture placement and the cinema-type dialog, run from the ribbon.</summary>
 Public Class ToolsTests
     ' The drawing area N19:W64 at the stand-in's default sizes: columns of 48 pt, rows of 15 pt.
     Private Const AreaLeft As Double = 624, AreaTop As Double = 270, AreaWidth As Double = 480, AreaBottom As Double = 960
