@@ -254,7 +254,7 @@ Finalizar:
         FileXlsVacio = excelApp.GetOpenFilename(Title:="Seleccionar Formato Numero Generador Autorizado", _
                     filefilter:="Excel files (*.xls*), *.xls*")
         ' Cancelling the dialog returns False, so Dir finds no such file and nothing is opened.
-        If Dir(FileXlsVacio, 0) = "" Then
+        If Dir(FileXlsVacio, vbNormal) = "" Then
         Else
             libro = colfilAct.Workbooks.Open(Filename:=FileXlsVacio)
             excelApp.DisplayAlerts = True
