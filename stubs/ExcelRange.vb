@@ -1,4 +1,4 @@
-' Stand-in for Excel's object model, part 2 (see Excel.vb): Range, Shapes/Shape (the sheet's pictures), Names/Name,
+' Stand-in for Excel's object model, continued from Excel.vb: Range, Shapes/Shape (the sheet's pictures), Names/Name,
 ' Hyperlinks, PageSetup, Tab and WorksheetFunction, over ClosedXML's cells, pictures and defined names.
 Imports System.Reflection
 Imports ClosedXML.Excel
